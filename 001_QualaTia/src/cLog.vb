@@ -87,7 +87,7 @@ Partial Public Class cLog
         listLog_DecodeMsg = New List(Of String)
     End Sub
 
-    Public Sub LogWriteToFile()
+    Public Sub LogWriteToFile(Optional ByVal FileNameHead As String = "", Optional ByVal FileNameEnd As String = "")
         If listMsg Is Nothing Then
             Exit Sub
         End If
@@ -109,7 +109,7 @@ Partial Public Class cLog
 
             ' Append mode with UTF-8; the writer is opened for each write, so the file is not held
             ' open between calls.
-            Dim sw As New StreamWriter(LogPath, True, System.Text.Encoding.UTF8)
+            Dim sw As New StreamWriter(LogPath(FileNameHead, FileNameEnd), True, System.Text.Encoding.UTF8)
             sw.Write(sb)
             sw.Dispose()
 

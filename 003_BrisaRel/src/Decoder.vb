@@ -325,12 +325,12 @@ Partial Public Class Decoder : Implements IDisposable
 
       If Data.Count < 86400 Then
          S_Time = Data(Data.Count - 1).Date_Time
-         D_Time = DateDiff(DateInterval.Second, Format(tmptime, "yyyy-MM-dd 00:00:00"), S_Time)
+         D_Time = DateDiff(DateInterval.Second, tmptime.Date, S_Time)
          If D_Time < 0 Then Return "Error 檔案時間設定有問題 StartDate:" & tmptime & ",LastDate:" & S_Time & ",需要檢查並設定車機時間和其他設定"
          For j = D_Time + 1 To 86399
             Try
                Tmp_Item = New Item(otherdriver)
-               Dim buf_time As DateTime = DateAdd(DateInterval.Second, j, Format(tmptime, "yyyy-MM-dd 00:00:00"))
+               Dim buf_time As DateTime = DateAdd(DateInterval.Second, j, tmptime.Date)
                Tmp_Item.Date_Time = buf_time.ToString("yyyy-MM-dd HH:mm:ss")
                Tmp_Item.State = "Null"
                Tmp_Item.Total_Sum_Speed = SpeedSum

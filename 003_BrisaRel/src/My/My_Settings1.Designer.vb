@@ -223,6 +223,18 @@ Namespace My
                 Me("VDR_Only_Show_Basic_Table") = value
             End Set
         End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
+        Public Property DebugMode() As Boolean
+            Get
+                Return CType(Me("DebugMode"),Boolean)
+            End Get
+            Set
+                Me("DebugMode") = value
+            End Set
+        End Property
     End Class
 End Namespace
 
