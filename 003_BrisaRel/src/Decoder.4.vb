@@ -563,6 +563,8 @@ Partial Public Class Decoder
 
                         'IO
                         sOther_Expansion_Data.IO_Status = bytes(bytesIndex)
+                        sOther_Expansion_Data.IO_Status_String = Get_IO_String(bytes(bytesIndex))
+                        sOther_Expansion_Data.ACC_Status = If(IsAccOn(i, sStartDateTime, bytes(bytesIndex)), "ON", "OFF")
                         bytesIndex += 1
 
                         listOther_Expansion_Data.Add(sOther_Expansion_Data)

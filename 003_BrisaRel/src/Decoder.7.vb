@@ -228,7 +228,8 @@ Partial Public Class Decoder
                             ' Each record is 7+4+1 = 12 bytes; IO_Status keeps the raw byte.
                             Dim otdt As New Protocol208.Other_Expansion_Data(ByteToBCD_Date(bArray, Idx, 7)) : Idx += 7
                             otdt.Total_Mileage = ByteToInt32(bArray, Idx, 4) : Idx += 4
-                            otdt.IO_Status = bArray(Idx) : Idx += 1
+                            otdt.IO_Status = bArray(Idx) : otdt.IO_Status_String = Get_IO_String(bArray(Idx))
+                            otdt.ACC_Status = If(IsAccOn(i, otdt.StartDateTime, bArray(Idx)), "ON", "OFF") : Idx += 1
                             Protocol208.listOther_Expansion_Data.Add(otdt)
                         Next
                     End If

@@ -49,6 +49,7 @@ Public Class frm208Report
     Private Sub frm208Report_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         '讀取系統Log對照表
         Dim strAppPath As String = System.IO.Path.GetDirectoryName(Application.ExecutablePath)
+        Create_Grid_Handles(tbcReport)
         ' The lookup workbook is resolved against the executable's folder, not the current working
         ' folder.
         mSystemLog.Read_Log_Code_Comment(strAppPath & "\ReferenceDoc\VSCC_V161_系統代碼.xlsx")
@@ -62,6 +63,19 @@ Public Class frm208Report
             tbcReport.TabPages.Remove(TabPage19)
             tbcReport.TabPages.Remove(TabPage18)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Under Mono a grid on a tab not yet shown rebuilds its columns when its handle is made, which
+    ''' drops the header texts and hidden columns set at binding; so the handles are made first.
+    ''' </summary>
+    Private Sub Create_Grid_Handles(Parent As Control)
+        For Each Child As Control In Parent.Controls
+            If TypeOf Child Is DataGridView Then
+                Dim Handle As IntPtr = Child.Handle
+            End If
+            Create_Grid_Handles(Child)
+        Next
     End Sub
 
     ''' <summary>
