@@ -72,7 +72,7 @@ Public Class frm208Report
     Private Sub Create_Grid_Handles(Parent As Control)
         For Each Child As Control In Parent.Controls
             If TypeOf Child Is DataGridView Then
-                Dim Handle As IntPtr = Child.Handle
+                Dim GridHandle As IntPtr = Child.Handle
             End If
             Create_Grid_Handles(Child)
         Next
