@@ -29,9 +29,16 @@ Public Class ShareTests
     End Sub
 
     <Fact>
-    Public Sub ByteToBig5_DecodesNamesAndAnswersMarkersOtherwise()
+    Public Sub ByteToHex_DropsOnlyLeadingZeroDigits()
+        Assert.Equal("A0001", mShare.ByteToHex({&H1, &H0, &HA}, 0, 3))
+        Assert.Equal({"5", "0"}, {mShare.ByteToHex({&H5}, 0, 1), mShare.ByteToHex({&H0}, 0, 1)})
+    End Sub
+
+    <Fact>
+    Public Sub Big5Text_DecodesNamesAndAnswersMarkersOtherwise()
         Dim name() As Byte = Text.Encoding.GetEncoding(950).GetBytes("速度 記錄")
         ReDim Preserve name(17)
+        Assert.Equal("速度", mShare.ByteToCHT(name, 0, 4))
         Assert.Equal("速度記錄", mShare.ByteToBig5(name, 0, 18))
         Assert.Equal("空字串", mShare.ByteToBig5({&H0, &H20, &H9, &H1}, 0, 4))
         Assert.Equal("此Byte陣列非Big5編碼", mShare.ByteToBig5({&HA4}, 0, 1))

@@ -54,10 +54,9 @@ Public Module mShare
             Dim RtVal As String = String.Empty
             Dim sTempData(Length - 1) As Byte
             Array.Copy(SourceData, StratIndex, sTempData, 0, Length)
-            ' ASCII decoding turns every byte above 0x7F into "?" and keeps null bytes in the
-            ' result.
-            Dim obj_ASCII = New ASCIIEncoding
-            RtVal = obj_ASCII.GetString(sTempData)
+            ' Big5 (code page 950) decoding keeps null bytes in the result.
+            Dim obj_Big5 = Encoding.GetEncoding(950)
+            RtVal = obj_Big5.GetString(sTempData)
             Return RtVal
         Catch ex As Exception
             Return String.Empty
@@ -166,13 +165,12 @@ Public Module mShare
                 Array.Reverse(sTempData)
             End If
             For i As Integer = 0 To sTempData.Length - 1
-                Dim sData As String = Hex(sTempData(i))
-                ' Zero bytes are dropped and the others are not padded, so {01,00,0A} on a
-                ' little-endian host gives "A1".
-                If sData <> "0" Then
-                    RtVal = RtVal & Hex(sTempData(i))
-                End If
+                RtVal = RtVal & Hex(sTempData(i)).PadLeft(2, "0"c)
             Next
+            ' Only leading zero digits are dropped, so {01,00,0A} on a little-endian host gives
+            ' "A0001" and all zeros give "0".
+            RtVal = RtVal.TrimStart("0"c)
+            If RtVal = String.Empty Then RtVal = "0"
             Return RtVal
         Catch ex As Exception
             Return String.Empty
