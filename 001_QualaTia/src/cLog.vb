@@ -109,9 +109,9 @@ Partial Public Class cLog
 
             ' Append mode with UTF-8; the writer is opened for each write, so the file is not held
             ' open between calls.
-            Dim sw As New StreamWriter(LogPath(FileNameHead, FileNameEnd), True, System.Text.Encoding.UTF8)
-            sw.Write(sb)
-            sw.Dispose()
+            Using sw As New StreamWriter(LogPath(FileNameHead, FileNameEnd), True, System.Text.Encoding.UTF8)
+                sw.Write(sb)
+            End Using
 
             ' Clear runs only after the write succeeds; if writing throws, the messages stay
             ' queued and go out with the next successful write.
@@ -145,9 +145,9 @@ Partial Public Class cLog
                 sb.AppendLine()
             Next
 
-            Dim sw As New StreamWriter(Log_Decode_Path, True, System.Text.Encoding.UTF8)
-            sw.Write(sb)
-            sw.Dispose()
+            Using sw As New StreamWriter(Log_Decode_Path, True, System.Text.Encoding.UTF8)
+                sw.Write(sb)
+            End Using
 
             listLog_DecodeMsg.Clear()
         Catch ex As Exception
