@@ -25,7 +25,7 @@ Public Module DayFiles
         Return Trip().Concat(Enumerable.Repeat({0, 0}, 60)).Concat(Trip()).ToList()
     End Function
 
-    Private Function Seconds(ByVal t As Date) As Byte()
+    Public Function Seconds(ByVal t As Date) As Byte()
         Return LE(CLng((t - Epoch).TotalSeconds), 4)
     End Function
 
@@ -56,15 +56,15 @@ Public Module DayFiles
     End Function
 
     ''' <summary>
-    ''' First byte FA: a 24-byte head, an FB driver, an F0 time, then 7-byte FC records, each one
-    ''' second of speed in tenths plus one repeated half second.
+    ''' First byte FA: a 24-byte head, an FB driver, an F0 time, then 7-byte (or 6-byte) FC records,
+    ''' each one second of speed in tenths plus one repeated half second.
     ''' </summary>
-    Public Function OldFormat() As Byte()
+    Public Function OldFormat(Optional ByVal RecordLength As Integer = 7) As Byte()
         Dim parts As New List(Of Byte()) From {Join({&HFA}, Ascii("CAR01     ", 11), Bcd("150203000000"), New Byte(5) {}),
                                                 Join({&HFB}, Ascii("DRV0001", 20)), Join({&HF0}, Bcd("150203080000"), {0})}
         For Each sec In Day()
             Dim tenths As Integer = sec(0) * 10
-            parts.Add({&HFC, CByte(sec(1) \ 50), 0, CByte(If(sec(1) > 0, 1, 0)), 0, CByte(tenths \ 16), CByte((tenths Mod 16) * 16 + 1)})
+            parts.Add(New Byte() {&HFC, CByte(sec(1) \ 50), 0, CByte(If(sec(1) > 0, 1, 0)), 0, CByte(tenths \ 16), CByte((tenths Mod 16) * 16 + 1)}.Where(Function(b, k) k <> 4 OrElse RecordLength = 7).ToArray())
         Next
         Return Join(parts.ToArray())
     End Function

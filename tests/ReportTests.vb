@@ -105,7 +105,7 @@ Public Class ReportTests
         DoubleClickRow(Shown(Of DataGridView)(frm, "dgvPosition_Head_Data"), 1)
         Dim positions = Shown(Of DataGridView)(frm, "dgvMinute_Position_Data")
         Assert.Equal(60, positions.Rows.Count)
-        Assert.Equal({"2015/02/03 09:01:00", "121.6001", "25.300"}, {Cell(positions, 1, 0), Cell(positions, 1, 1), Cell(positions, 1, 2)})
+        Assert.Equal({"2015/02/03 09:01:00", "121.6001", "25.0300"}, {Cell(positions, 1, 0), Cell(positions, 1, 1), Cell(positions, 1, 2)})
     End Sub
 
     <Fact>
@@ -126,6 +126,7 @@ Public Class ReportTests
 
     <Fact>
     Public Sub LookupButtons_OpenWindowsListingTheWorkbook()
+        Assert.True(mSystemLog.Read_Log_Code_Comment(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ReferenceDoc", "VSCC_V161_系統代碼.xlsx")))
         Dim frm = Open(Write("20150203_A_CAR01.bin", Dynamic()))
         Shown(Of Button)(frm, "btnShowCode_Comment").PerformClick()
         Find(Of Button)(frm, "btnShowErrorMsg").PerformClick()

@@ -79,7 +79,7 @@ Partial Public Class Decoder
                         History_End_Date = DateTime.Parse(Format(DateCha, "yyyy-MM-dd 00:00:00"))
                         ' Records dated on a different day than the file name are dropped, so Data
                         ' only holds seconds of Data_Date.
-                        If (History_End_Date <> Data_Date) Then GoTo Err_Jump
+                        If (History_End_Date <> Data_Date) Then Byte_Pos += 31 : GoTo Err_Jump
 
                         ' Integer division. Example: 123456 becomes 1234.
                         B_Total_Distance = BitConverter.ToUInt32(tmpAry, 6) \ 100
@@ -194,8 +194,8 @@ Err_Jump:
                 Data.Add(Check_Datas(A).Data)
             End If
         Next
-        ' Throws if no record survived, since Data is empty.
-        Dim LastTime As String = Data(Data.Count - 1).Date_Time
+        ' With no record left, no slot matches the empty LastTime, so every second is filled.
+        Dim LastTime As String = If(Data.Count > 0, Data(Data.Count - 1).Date_Time, "")
         Dim FoundLastTime As Boolean = False
         Dim lastinsert_iCD As Integer = 0
 

@@ -129,11 +129,11 @@ skip:
                     Case "FA"
                         Try
                             Dim New_Time As Date = CDate("20" + Format(Val(Hex(Raw_data_chr(i + 12))), "00") + "/" + Hex(Raw_data_chr(i + 13)) + "/" + Hex(Raw_data_chr(i + 14)) + " " + Hex(Raw_data_chr(i + 15)) + ":" + Hex(Raw_data_chr(i + 16)) + ":" + Hex(Raw_data_chr(i + 17)))
-                            Dim xZero As Date = CDate(XTime.ToString("yyyy-MM-dd 00:00:00"))
+                            Dim xZero As Date = CDate(New_Time.ToString("yyyy-MM-dd 00:00:00"))
 
                             ' The placeholder date means no FA header has set the day yet.
-                            ' After that, if the day of the last decoded time differs from
-                            ' Data_Date, Err_Msg is set and this header is otherwise ignored.
+                            ' After that, if this header's day differs from Data_Date, Err_Msg
+                            ' is set and this header is otherwise ignored.
                             If Not Format(Data_Date, "yyyy-MM-dd") = "1980-09-19" Then
                                 If Not Format(Data_Date, "yyyy-MM-dd") = Format(xZero, "yyyy-MM-dd") Then
                                     Err_Msg = "Multi Days"
@@ -405,7 +405,8 @@ skip:
                                     End If
                                     Unkonwn_Data_Count = 0
                                     ' This jumps back above the For, which starts i at 0
-                                    ' again.
+                                    ' again, with the rows and sums of the first pass dropped.
+                                    Data.Clear() : Current_Sum_Speed = 0 : Trip_Sum_Distance_Tmp = 0 : Speedtmp = 0
                                     GoTo skip
                                 End If
                             End If

@@ -18,7 +18,7 @@ Partial Public Class Decoder
 
         ' Every read below indexes this array. A read past its end throws
         ' IndexOutOfRangeException, which the outer Catch handles.
-        Dim bytes() As Byte = My.Computer.FileSystem.ReadAllBytes(filename)
+        Dim bytes() As Byte
 
         Dim QueryRows As Integer = 0
         Dim LastEndDate As DateTime
@@ -95,6 +95,7 @@ Partial Public Class Decoder
         Dim ExtensionDataLen As Integer = 2
 
         Try
+            bytes = My.Computer.FileSystem.ReadAllBytes(filename)
 
             ' 檔案標頭
             FileHeader = ByteToInt32(bytes, bytesIndex, 2)
@@ -489,9 +490,9 @@ Partial Public Class Decoder
                         Dim Decimal_s As String = ByteToInt32(bytes, bytesIndex, 2)
                         bytesIndex += 2
 
-                        ' The parts are joined as decimal text without padding. For example, 121
-                        ' and 345 give "121.345", and 121 and 5 give "121.5".
-                        tmpMinute_Position_Data.Longitude = Int + "." + Decimal_s
+                        ' The parts are joined as decimal text, the fraction padded to four digits.
+                        ' For example, 121 and 345 give "121.0345", and 121 and 5 give "121.0005".
+                        tmpMinute_Position_Data.Longitude = Int + "." + Decimal_s.PadLeft(4, "0"c)
 
                         '緯度數字
                         Dim Int_2 As String = ByteToInt32(bytes, bytesIndex, 2)
@@ -500,7 +501,7 @@ Partial Public Class Decoder
                         Dim Decimal_s_2 As String = ByteToInt32(bytes, bytesIndex, 2)
                         bytesIndex += 2
 
-                        tmpMinute_Position_Data.Latitude = Int_2 + "." + Decimal_s_2
+                        tmpMinute_Position_Data.Latitude = Int_2 + "." + Decimal_s_2.PadLeft(4, "0"c)
 
                         '海拔
                         tmpMinute_Position_Data.Altitude = ByteToInt32(bytes, bytesIndex, 2)
@@ -665,8 +666,9 @@ Partial Public Class Decoder
                 ' texts.
                 thisItem1.Date_Time = Format(mData_Date.AddMilliseconds(currentSeconds * 500), "yyyy/MM/dd HH:mm:ss.fff")
 
-                ' Without block six, Total_Sum_Speed is never set here and keeps Item's default.
-                If OtherExpansion = "5" Then
+                ' Without block six or its records, Total_Sum_Speed is never set here and keeps
+                ' Item's default.
+                If OtherExpansion = "5" AndAlso listOther_Expansion_Data.Count > 0 Then
                     Dim ExpansionData As Date
                     Dim UnTilExpansionData As Date
                     Dim NextExpansionData As Date
@@ -698,21 +700,18 @@ Partial Public Class Decoder
 
                         ' At the last index NextExpansionData keeps the value set on an earlier
                         ' pass, the last record's time. With a single record it stays
-                        ' DateTime.MinValue, and the difference below then exceeds Integer and
-                        ' throws.
+                        ' DateTime.MinValue, so the last branch below takes that record.
                         If Expansionindex + 1 <= listOther_Expansion_Data.Count - 1 Then
                             Dim Expansion_Data As Other_Expansion_Data = listOther_Expansion_Data(Expansionindex + 1)
                             NextExpansionData = DateTime.Parse(Expansion_Data.StartDateTime)
                         End If
 
                         Dim diff_Expansion As TimeSpan = ExpansionData.Subtract(UnTilExpansionData)
-                        ' A TotalMilliseconds above 2,147,483,647 (about 24.8 days) does not fit
-                        ' in Integer and throws OverflowException. A record that far from the slot
-                        ' ends the whole decode in the outer Catch.
-                        Dim PreSdatetimeDiff As Integer = diff_Expansion.TotalMilliseconds
+                        ' Long, as the records are not limited to the day.
+                        Dim PreSdatetimeDiff As Long = diff_Expansion.TotalMilliseconds
 
                         Dim secdiff_Expansion As TimeSpan = ExpansionData.Subtract(NextExpansionData)
-                        Dim NextSdatetimeDiff As Integer = secdiff_Expansion.TotalMilliseconds
+                        Dim NextSdatetimeDiff As Long = secdiff_Expansion.TotalMilliseconds
 
 
                         ' Before the first record, the first record's mileage is used. From record
@@ -736,8 +735,6 @@ Partial Public Class Decoder
                             If Expansionindex < listOther_Expansion_Data.Count - 1 Then
                                 Expansionindex += 1
                             Else
-                                ' With zero records Count - 1 is -1, so this branch runs and
-                                ' reading index 0 throws, which ends in the outer Catch.
                                 Dim Expansion_Data As Other_Expansion_Data = listOther_Expansion_Data(Expansionindex)
                                 thisItem1.Total_Sum_Speed = Expansion_Data.Total_Mileage
                                 Exit Do
@@ -908,7 +905,7 @@ Partial Public Class Decoder
                             DateTime.TryParse(newSpeed_Data.StartDateTime, startTime)
                             For j As Integer = 0 To newSpeed_Data.Speed.Count - 1
                                 Try
-                                    Dim Diff As Integer
+                                    Dim Diff As Long
                                     Dim SpeedTime As Date
                                     Dim SpeedData As Speed_Data
                                     ' Parse again drops the 500 ms, so readings j and j+1 share

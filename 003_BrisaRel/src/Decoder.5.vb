@@ -360,7 +360,7 @@ Partial Public Class Decoder
                                 ' even or odd slot, as in the speed loop above.
                                 Dim _tmpDate As Date = Date.Parse(_start2.AddMilliseconds(A * 500))
                                 Dim diff_Time As TimeSpan = _tmpDate.Subtract(_start4)
-                                Dim Data_Gap_Second As Int32 = (diff_Time.TotalSeconds)
+                                Dim Data_Gap_Second As Int64 = (diff_Time.TotalSeconds)
                                 If Data_Gap_Second > -1 AndAlso Data_Gap_Second < 86400 Then
                                     _Data2 = New Item
                                     If A Mod 2 = 0 Then '(Mod = 餘數)

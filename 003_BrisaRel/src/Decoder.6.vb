@@ -377,7 +377,7 @@ Partial Public Class Decoder
                         '---------分鐘時速值-------------
                         For cnt_Speed_2 = 0 To listSpeed_Data(cnt_Speed_1).Speed.Count - 1
                             Dim tmpDate As DateTime
-                            Dim SecondIndex2 As Int32
+                            Dim SecondIndex2 As Int64
                             Try
                                 ' Going through a string drops the extra half second, so
                                 ' SecondIndex2 is a whole second and the parity of cnt_Speed_2

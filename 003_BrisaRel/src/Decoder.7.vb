@@ -95,20 +95,19 @@ Partial Public Class Decoder
                 Case "2"
                     ' The 36-byte name and address fields are skipped, not decoded; fixed text
                     ' is stored instead.
-                    Protocol208.Manufacturer_Name = "範例電子有限公司" : Idx += 36
-                    Protocol208.Manufacturer_Address = "範例市範例路一號" : Idx += 36
-                    ' The header fields below are read even when Data_Length is under
-                    ' Min_Data_Length: 36+36+8+4+7+4+8+17 = 120 bytes in all.
-                    Protocol208.Device_ID = ByteToASCII(bArray, Idx, 8) : Idx += 8
-                    Protocol208.Firmware_Version = ByteToASCII(bArray, Idx, 4) : Idx += 4
-                    Protocol208.Firmware_Setup_DateTime = ByteToBCD_Date(bArray, Idx, 7) : Idx += 7
-                    Protocol208.Manufacture_Year = ByteToASCII(bArray, Idx, 4) : Idx += 4
-                    Protocol208.Certification_No = ByteToASCII(bArray, Idx, 8) : Idx += 8
-                    Protocol208.License_Plate_No = ByteToASCII(bArray, Idx, 17) : Idx += 17
-                    ' Bus_ID and Car_Engine both take the plate number read just above.
-                    Bus_ID = Protocol208.License_Plate_No
-                    Car_Engine = Protocol208.License_Plate_No
                     If Data_Length >= Min_Data_Length Then
+                        Protocol208.Manufacturer_Name = "範例電子有限公司" : Idx += 36
+                        Protocol208.Manufacturer_Address = "範例市範例路一號" : Idx += 36
+                        ' The header fields below take 36+36+8+4+7+4+8+17 = 120 bytes in all.
+                        Protocol208.Device_ID = ByteToASCII(bArray, Idx, 8) : Idx += 8
+                        Protocol208.Firmware_Version = ByteToASCII(bArray, Idx, 4) : Idx += 4
+                        Protocol208.Firmware_Setup_DateTime = ByteToBCD_Date(bArray, Idx, 7) : Idx += 7
+                        Protocol208.Manufacture_Year = ByteToASCII(bArray, Idx, 4) : Idx += 4
+                        Protocol208.Certification_No = ByteToASCII(bArray, Idx, 8) : Idx += 8
+                        Protocol208.License_Plate_No = ByteToASCII(bArray, Idx, 17) : Idx += 17
+                        ' Bus_ID and Car_Engine both take the plate number read just above.
+                        Bus_ID = Protocol208.License_Plate_No
+                        Car_Engine = Protocol208.License_Plate_No
                         ' Each correction record is 36+4+4+7+7 = 58 bytes.
                         Protocol208.Correction_Count = ByteToInt32(bArray, Idx, 2) : Idx += 2
                         For i As Integer = 0 To Protocol208.Correction_Count - 1 Step 1
@@ -206,12 +205,13 @@ Partial Public Class Decoder
                                 Dim add As New Protocol208.Minute_Position_Data
                                 Dim aa As String = ByteToInt32(bArray, Idx, 2) : Idx += 2
                                 Dim bb As String = ByteToInt32(bArray, Idx, 2) : Idx += 2
-                                ' Joined as text from two 2-byte integers, so 121 and 3456
-                                ' give "121.3456".
-                                add.Longitude = aa + "." + bb
+                                ' Joined as text from two 2-byte integers, the fraction padded
+                                ' to four digits, so 121 and 3456 give "121.3456" and 121 and
+                                ' 50 give "121.0050".
+                                add.Longitude = aa + "." + bb.PadLeft(4, "0"c)
                                 Dim aa2 As String = ByteToInt32(bArray, Idx, 2) : Idx += 2
                                 Dim bb2 As String = ByteToInt32(bArray, Idx, 2) : Idx += 2
-                                add.Latitude = aa2 + "." + bb2
+                                add.Latitude = aa2 + "." + bb2.PadLeft(4, "0"c)
                                 add.Altitude = ByteToInt32(bArray, Idx, 2) : Idx += 2
                                 add.Average_Speed = ByteToInt32(bArray, Idx, 1) : Idx += 1
                                 ListTemp.Add(add)

@@ -113,26 +113,28 @@ Partial Public Class Decoder : Implements IDisposable
                     End If
 
                 Case "3" '記錄卡資訊檔
-                    '直接以固定值為主
-                    Manufacturer_Name = "示範公司"
-                    Idx += 36
-                    Manufacturer_Address = "示範市示範區示範路1號"
-                    Idx += 36
-                    Device_ID = ByteToASCII(bArray, Idx, 8)
-                    Idx += 8
-                    Firmware_Version = ByteToASCII(bArray, Idx, 4)
-                    Idx += 4
-                    Firmware_Setup_DateTime = ByteToBCD_Date(bArray, Idx, 7)
-                    Idx += 7
-                    Manufacture_Year = ByteToASCII(bArray, Idx, 4)
-                    Idx += 4
-                    Certification_No = ByteToASCII(bArray, Idx, 8)
-                    Idx += 8
-                    License_Plate_No = ByteToASCII(bArray, Idx, 17)
-                    Idx += 17
-                    ' Bus_ID and Car_Engine both take the plate number.
-                    Bus_ID = License_Plate_No
-                    Car_Engine = License_Plate_No
+                    If Data_Length >= Min_Data_Length Then
+                        '直接以固定值為主
+                        Manufacturer_Name = "示範公司"
+                        Idx += 36
+                        Manufacturer_Address = "示範市示範區示範路1號"
+                        Idx += 36
+                        Device_ID = ByteToASCII(bArray, Idx, 8)
+                        Idx += 8
+                        Firmware_Version = ByteToASCII(bArray, Idx, 4)
+                        Idx += 4
+                        Firmware_Setup_DateTime = ByteToBCD_Date(bArray, Idx, 7)
+                        Idx += 7
+                        Manufacture_Year = ByteToASCII(bArray, Idx, 4)
+                        Idx += 4
+                        Certification_No = ByteToASCII(bArray, Idx, 8)
+                        Idx += 8
+                        License_Plate_No = ByteToASCII(bArray, Idx, 17)
+                        Idx += 17
+                        ' Bus_ID and Car_Engine both take the plate number.
+                        Bus_ID = License_Plate_No
+                        Car_Engine = License_Plate_No
+                    End If
 
                 Case "4" '修正記錄
                     ' Each correction is 58 bytes: 36 name, 4 + 4 kilometres, 7 + 7 times.
@@ -290,15 +292,15 @@ Partial Public Class Decoder : Implements IDisposable
                             Idx += 2
                             strB = CStr(ByteToInt32(bArray, Idx, 2, False))
                             Idx += 2
-                            ' Built as text "whole.fraction" from two separate 2-byte integers
-                            ' with no padding, e.g. 121 and 50 give "121.50".
-                            _objMinutePositionData.Longitude = String.Concat(strA, ".", strB)
+                            ' Built as text "whole.fraction" from two separate 2-byte integers,
+                            ' the fraction padded to four digits, e.g. 121 and 50 give "121.0050".
+                            _objMinutePositionData.Longitude = String.Concat(strA, ".", strB.PadLeft(4, "0"c))
                             '緯度
                             strA = CStr(ByteToInt32(bArray, Idx, 2, False))
                             Idx += 2
                             strB = CStr(ByteToInt32(bArray, Idx, 2, False))
                             Idx += 2
-                            _objMinutePositionData.Latitude = String.Concat(strA, ".", strB)
+                            _objMinutePositionData.Latitude = String.Concat(strA, ".", strB.PadLeft(4, "0"c))
                             '海拔
                             _objMinutePositionData.Altitude = CStr(ByteToInt32(bArray, Idx, 2, False))
                             Idx += 2

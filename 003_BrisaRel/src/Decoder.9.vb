@@ -74,10 +74,9 @@ Partial Public Class Decoder : Implements IDisposable
             ' Character 6 of the padded string is bit 1 (value 2). In "00000110" it is "1", so ACC
             ' counts as on.
             Dim IO_Caulation As String = str_BitNo.Substring(6, 1)
-            ' IO_DateTime is parsed only in debug mode. A value DateTime.Parse rejects then lands
-            ' in the catch, and the result is False whatever the bit.
+            ' In debug mode IO_DateTime is logged as given, already yyyy/MM/dd HH:mm:ss text.
             If My.Settings.DebugMode = True Then
-                LogInfo.Add_Log_Decode("[Table 10 其他擴充資料表]" & "[索引資訊：" & IndexInfo & "][時間：" & Format(DateTime.Parse(IO_DateTime), "yyyy/MM/dd HH:mm:ss") & "][IO狀態：" & str_BitNo & "][ACC狀態：" & IO_Caulation & "]")
+                LogInfo.Add_Log_Decode("[Table 10 其他擴充資料表]" & "[索引資訊：" & IndexInfo & "][時間：" & IO_DateTime & "][IO狀態：" & str_BitNo & "][ACC狀態：" & IO_Caulation & "]")
             End If
 
             If IO_Caulation = "0" Then

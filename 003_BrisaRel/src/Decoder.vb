@@ -87,6 +87,7 @@ Partial Public Class Decoder : Implements IDisposable
 
    Function New_Decode(ByVal filename As String) As String
       Data.Clear()
+      TmpData.Clear()
       Dim content(Nothing) As Byte
 
       content = My.Computer.FileSystem.ReadAllBytes(filename)
@@ -307,7 +308,8 @@ Partial Public Class Decoder : Implements IDisposable
                      Tmp_Item.D11 = "1"
                   End If
 
-                  If Tmp_Item.Date_Time IsNot Nothing Then Data(Data.Count - 1) = Tmp_Item
+                  Dim D5_Index As Integer = TmpData.BinarySearch(Tmp_Item.Date_Time)
+                  If D5_Index >= 0 Then Data(D5_Index) = Tmp_Item
                   index = index + 1
                Case "FF"
                   Continue For
@@ -315,14 +317,14 @@ Partial Public Class Decoder : Implements IDisposable
          Next
 
       Catch ex As Exception
-         Dim sw As StreamWriter = My.Computer.FileSystem.OpenTextFileWriter("D:\log.txt", True)
-         sw.WriteLine(ex.Message & ex.StackTrace)
-         sw.Close()
+         QualaTia.尚未分類模組.LogInfo.Add_Log_Decode(ex.Message & ex.StackTrace)
+         Return "Error 檔案解析發生異常：" & ex.Message
       End Try
 
       Dim S_Time As DateTime
       Dim D_Time As Long
 
+      If Data.Count = 0 Then Return "Error 檔案內沒有任何行車資料紀錄"
       If Data.Count < 86400 Then
          S_Time = Data(Data.Count - 1).Date_Time
          D_Time = DateDiff(DateInterval.Second, tmptime.Date, S_Time)

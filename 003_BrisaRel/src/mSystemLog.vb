@@ -65,7 +65,7 @@ Public Module mSystemLog
             End If
 
             Dim fs As New IO.FileStream(FilePath, IO.FileMode.Open, IO.FileAccess.Read)
-            Dim Workbook As Object = New Object
+            Dim Workbook As Object = Nothing
             Dim FileName As String = String.Empty
             Dim BaseName As String = String.Empty
             Dim Extension As String = String.Empty
@@ -81,6 +81,7 @@ Public Module mSystemLog
             ElseIf Extension.ToUpper() = ".xlsx".ToUpper() Then
                 Workbook = New XSSFWorkbook(fs)
             End If
+            fs.Close()
 
             If Workbook Is Nothing Then
                 LogInfo.Add("檔案(" & FileName & ")之Excel工作簿無法正常被NPOI套件讀取，請進一步確認此問題之原因.")
@@ -205,6 +206,7 @@ Public Module mSystemLog
                 Next
             End If
 #End Region
+            Return True
 
         Catch ex As Exception
             ' Exceptions end the load here. Lists already filled before the failure keep their
@@ -290,7 +292,7 @@ Public Module mSystemLog
                                                 ' beyond the tenth decimal place are rounded away.
                                                 Value = String.Format("{0:#########0.##########}", base / CDbl(st))
                                             Else
-                                                Value = CStr(base * CInt(st))
+                                                Value = String.Format("{0:#########0.##########}", base * CDbl(st))
                                             End If
                                         Else
                                             Value = Cell.NumericCellValue.ToString().Trim()
@@ -303,10 +305,10 @@ Public Module mSystemLog
                                     End Try
                                 Case CellType.Boolean
                                     DataType = "Boolean"
-                                    Value = Cell.StringCellValue.ToString.Trim()
+                                    Value = Cell.ToString.Trim()
                                 Case CellType.Error
                                     DataType = "Error"
-                                    Value = Cell.StringCellValue.ToString.Trim()
+                                    Value = Cell.ToString.Trim()
                                 Case CellType.Blank
                                     DataType = "Blank"
                                     Value = Cell.StringCellValue.ToString.Trim()
