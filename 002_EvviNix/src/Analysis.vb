@@ -244,9 +244,7 @@ Public Class Analysis
             New_Trip("Data_Date") = Format(CDate(Tmp_Item.Date_Time), "yyyy-MM-dd")
             New_Trip("Driver_Num") = Data(86399).Driver_Num
             New_Trip("Line_ID") = Line_ID
-            ' An open trip's idle count is halved with integer division here, e.g. 7 becomes 3,
-            ' unlike trips closed inside the loop.
-            New_Trip("Idle_Time") = Idle_Time \ 2
+            New_Trip("Idle_Time") = Idle_Time
             New_Trip("End_DateTime") = Format(CDate(Data(86399).Date_Time), "yyyy-MM-dd HH:mm:ss")
             New_Trip("End_Lon") = Data(86399).Lon
             New_Trip("End_Lan") = Data(86399).Lan
@@ -447,6 +445,9 @@ Public Class Analysis
                 If PT > Acc_Config.Endure_Time Then
                     Start_Spike = True
                 End If
+                If Event_Max < Tmp_Acc Then
+                    Event_Max = Tmp_Acc
+                End If
                 CD = CDate(Tmp_Item.Date_Time)
                 Tmp_Idle = 0
             Else
@@ -469,11 +470,11 @@ Public Class Analysis
                         ' change measured afterwards spans the skipped seconds.
                         i += (Acc_Config.Interval * 2)
                         C += 1
-                        PT = 0 : Tmp_Idle = 0
+                        PT = 0 : Tmp_Idle = 0 : Event_Max = 0
                         Start_Spike = False
                     End If
                 Else
-                    PT = 0 : Tmp_Idle = 0
+                    PT = 0 : Tmp_Idle = 0 : Event_Max = 0
                 End If
             End If
             Tmp_Speed = Tmp_Item.Speed
@@ -507,6 +508,9 @@ Public Class Analysis
                 If PT > Brake_Config.Endure_Time Then
                     Start_Spike = True
                 End If
+                If Event_Max < Tmp_Acc Then
+                    Event_Max = Tmp_Acc
+                End If
                 CD = CDate(Tmp_Item.Date_Time)
                 Tmp_Idle = 0
             Else
@@ -527,11 +531,11 @@ Public Class Analysis
                         'Exceptional Case: Indicator Time <= interval Time
                         i += (Brake_Config.Interval * 2)
                         C += 1
-                        PT = 0 : Tmp_Idle = 0
+                        PT = 0 : Tmp_Idle = 0 : Event_Max = 0
                         Start_Spike = False
                     End If
                 Else
-                    PT = 0 : Tmp_Idle = 0
+                    PT = 0 : Tmp_Idle = 0 : Event_Max = 0
                 End If
             End If
             Tmp_Speed = Tmp_Item.Speed
@@ -605,7 +609,7 @@ Public Class Analysis
                         Start_Lon = Tmp_Item.Lon
                         Start_Lan = Tmp_Item.Lan
                         Start_Speed = Tmp_Item.Speed
-                        Event_RPM = Tmp_Item.RPM
+                        Event_RPM = 0
                         Tmp_Idle_RPM = 0
                     End If
                     PT += 1

@@ -139,8 +139,7 @@ Public Class Analysis_20121224
                 dr("Start_Lon") = ID.Lon
                 dr("Start_Lan") = ID.Lan
                 IN_TRIP = True
-                ' Once set, IS_END stays True for the rest of this call, so every later trip ends
-                ' only when D0 is "0" and no longer ends when RPM drops to 0.
+                ' A trip started by D0 ends only when D0 is "0", not when RPM drops to 0.
                 IS_END = True
             End If
             If ID.Speed > MAX_SPEED Then MAX_SPEED = ID.Speed
@@ -172,6 +171,7 @@ Public Class Analysis_20121224
                 MAX_SPEED = 0
             ElseIf Type1 = "Acc" AndAlso IS_END = True AndAlso ID.D0 = "0" AndAlso IN_TRIP = True Then
                 IN_TRIP = False
+                IS_END = False
                 EP = i
                 dr("Car_ID") = CarID
                 dr("Data_Date") = Format(CDate(ID.Date_Time), "yyyy-MM-dd")
@@ -202,7 +202,7 @@ Public Class Analysis_20121224
             ' The end fields of an over-day trip come from the last row of the day.
             dr("Driver_Num") = Data(&H1517F).Driver_Num
             dr("Line_ID") = Line_ID
-            dr("Idle_Time") = Idle_Time \ 2
+            dr("Idle_Time") = Idle_Time
             dr("End_DateTime") = Format(CDate(Data(&H1517F).Date_Time), "yyyy-MM-dd HH:mm:ss")
             dr("End_Lon") = Data(&H1517F).Lon
             dr("End_Lan") = Data(&H1517F).Lan
@@ -260,6 +260,7 @@ Public Class Analysis_20121224
                 ' The event needs more than Endure_Time consecutive qualifying rows. With
                 ' Endure_Time 3, the fourth row arms it.
                 If (Time_Count > Acc_Config.Endure_Time) Then Event_Start = True
+                If (MAX_Speed < dif_Speed) Then MAX_Speed = dif_Speed
                 End_Time = CDate(ID.Date_Time)
                 RunTime_Count = 0
             ElseIf Event_Start Then
@@ -286,12 +287,14 @@ Public Class Analysis_20121224
                     Abnormal_Count += 1
                     Time_Count = 0
                     RunTime_Count = 0
+                    MAX_Speed = 0
                     Event_Start = False
                 End If
             Else
                 ' A run that ends before it is armed is discarded.
                 Time_Count = 0
                 RunTime_Count = 0
+                MAX_Speed = 0
             End If
             Before_Speed = ID.Speed
         Next
@@ -325,6 +328,8 @@ Public Class Analysis_20121224
                 End If
                 Time_Count += 1
                 If (Time_Count > Brake_Config.Endure_Time) Then Event_Start = True
+                ' The strongest drop is the most negative change, e.g. -10 against -8.
+                If (MAX_Speed > dif_Speed) Then MAX_Speed = dif_Speed
                 End_Time = CDate(ID.Date_Time)
                 RunTime_Count = 0
             ElseIf Event_Start Then
@@ -345,11 +350,13 @@ Public Class Analysis_20121224
                     Abnormal_Count += 1
                     Time_Count = 0
                     RunTime_Count = 0
+                    MAX_Speed = 0
                     Event_Start = False
                 End If
             Else
                 Time_Count = 0
                 RunTime_Count = 0
+                MAX_Speed = 0
             End If
             Before_Speed = ID.Speed
         Next

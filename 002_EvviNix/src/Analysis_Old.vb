@@ -176,6 +176,7 @@ Public Class Analysis_Old
                         Max_Speed = 0
                     ElseIf Is_Start = True AndAlso Temp_Item.D0 = "0" AndAlso Is_Have_Down = True Then
                         Is_Start = False
+                        Is_Have_Down = False
                         Turn_Addr = End_Addr
                         Buf("Driver_Num") = Temp_Item.Driver_Num
                         Buf("Idle_Time") = Idle_Time
@@ -190,16 +191,15 @@ Public Class Analysis_Old
                         Max_Speed = 0
                     End If
                 Next
-                ' After the loop End_Addr is 172800, so this gives 172799. Check_All's step-2
-                ' scans from an even Start_Addr still stop at 172798, the last record read.
-                End_Addr -= 1
+                ' After the loop End_Addr is 172800, so this gives 172798, the last record read.
+                End_Addr -= 2
                 ' A trip still running at the last record is closed there and marked Over_Day = 1.
                 ' Trips closed inside the loop get 0.
                 If Is_Start = True Then
                     Is_Start = False
                     Turn_Addr = End_Addr
                     Buf("Driver_Num") = Data(172798).Driver_Num
-                    Buf("Idle_Time") = Idle_Time \ 2
+                    Buf("Idle_Time") = Idle_Time
                     Buf("End_DateTime") = Format(CDate(Data(172798).Date_Time), "yyyy-MM-dd HH:mm:ss")
                     Buf("End_Lon") = Data(172798).Lon
                     Buf("End_Lan") = Data(172798).Lan
@@ -422,11 +422,11 @@ Public Class Analysis_Old
             For Ser = SP To EP Step 2
                 If Data(Ser).Speed > 0 Then
                     '如果检测到冷启动阈值
-                    If EP - Ser < (.Cool_Config.Check_Value * 2) Then
+                    If Ser - SP < (.Warm_Config.Check_Value * 2) Then
                         Buf = Event_Table.NewRow
                         Buf("Driver_Num") = Data(Ser).Driver_Num
-                        Buf("Event_Type") = "Cool"
-                        Buf("Event_Value") = Format(TimeSpan.FromSeconds(Math.Abs(Ser - EP) \ 2).TotalMinutes, "#")
+                        Buf("Event_Type") = "Warm"
+                        Buf("Event_Value") = Format(TimeSpan.FromSeconds(Math.Abs(Ser - SP) \ 2).TotalMinutes, "#")
                         Buf("Check_Value") = .Warm_Config.Check_Value
                         Buf("Start_DateTime") = Format(CDate(Data(SP).Date_Time), "yyyy-MM-dd HH:mm:ss")
                         Buf("End_DateTime") = Format(CDate(Data(Ser).Date_Time), "yyyy-MM-dd HH:mm:ss")
@@ -473,6 +473,7 @@ Public Class Analysis_Old
                         Temp_Time = 0
                     End If
                     Temp_Time += 1
+                    If Temp_Time = 1 OrElse Next_Speed > Event_Value Then Event_Value = Next_Speed
                 Else
                     If Is_Start = True AndAlso Temp_Time >= .Acc_Config.Endure_Time Then
                         '时间结束
@@ -494,6 +495,7 @@ Public Class Analysis_Old
                     End If
                     Is_Start = False
                 End If
+                Yes_Speed = Temp_Item.Speed
             Next
         End With
         Return Count
@@ -532,6 +534,7 @@ Public Class Analysis_Old
                         Temp_Time = 0
                     End If
                     Temp_Time += 1
+                    If Temp_Time = 1 OrElse Next_Speed < Event_Value Then Event_Value = Next_Speed
                 Else
                     If Is_Start = True AndAlso Temp_Time >= .Brake_Config.Endure_Time Then
                         '时间结束
@@ -553,6 +556,7 @@ Public Class Analysis_Old
                     End If
                     Is_Start = False
                 End If
+                Yes_Speed = Temp_Item.Speed
             Next
         End With
         Return Count
