@@ -65,11 +65,16 @@ Public Class AnalysisTests
         Assert.Equal(1, byAcc.Trips_Table.Rows.Count)
     End Sub
 
+    ''' <summary>A trip from 23:53:20, idle for 101 s, then at 40 km/h past the day's end.</summary>
+    Private Shared Sub AddOpenTrip(ByVal Data As ArrayList)
+        SetSeconds(Data, 86000, 101, 0, 800)
+        SetSeconds(Data, 86101, 299, 40, 1500)
+    End Sub
+
     <Fact>
     Public Sub TripOpenAtTheDayEnd_IsOverDayWithItsFullIdle()
         Dim data = QuietDay()
-        SetSeconds(data, 86000, 101, 0, 800)
-        SetSeconds(data, 86101, 299, 40, 1500)
+        AddOpenTrip(data)
         Dim analysis As New Analysis
         analysis.Main_Analysis("C", 1, data, "RPM", 1, "JAS201")
         Assert.Equal({"1", "101", "2015-02-03 23:59:59"}, {analysis.Trips_Table.Rows(0)("Over_Day"), analysis.Trips_Table.Rows(0)("Idle_Time"), analysis.Trips_Table.Rows(0)("End_DateTime")})
@@ -113,8 +118,7 @@ Public Class AnalysisTests
         Dim data = QuietDay()
         SetSeconds(data, 100, 100, 0, 0, "1"c)
         AddRamp(data, 300)
-        SetSeconds(data, 86000, 101, 0, 800)
-        SetSeconds(data, 86101, 299, 40, 1500)
+        AddOpenTrip(data)
         Dim analysis As New Analysis_20121224
         analysis.Set_Config("Acc", 4, 3, 2)
         analysis.Set_Config("Brake", -12, 2, 2)
@@ -137,8 +141,7 @@ Public Class AnalysisTests
         SetSeconds(data, 1100, 1900, 40, 1500)
         For k = 0 To 2 : SetSeconds(data, 1200 + k, 1, 50 + 10 * k, 1500) : SetSeconds(data, 1300 + k, 1, 60 - 10 * k, 1500) : Next
         SetSeconds(data, 1203, 97, 70, 1500)
-        SetSeconds(data, 86000, 101, 0, 800)
-        SetSeconds(data, 86101, 299, 40, 1500)
+        AddOpenTrip(data)
         Dim analysis As New Analysis_Old With {.Has_RPM = True}
         analysis.Set_Config("Warm", 120, 0, 0)
         analysis.Set_Config("Acc", 0.5, 2, 0)

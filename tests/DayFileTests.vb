@@ -11,7 +11,7 @@ Public Class DayFileTests
     ''' </summary>
     Private Shared Sub DecodeDay(ByVal Name As String, ByVal Bytes As Byte(), ByVal Result As String, ByVal Speed As Integer, ByVal BusID As String, ByVal Driver As String)
         Dim decoder As New Decoder
-        ' One decoder is used again for the next file, as for the day before here.
+        ' The decoder has decoded a file already, as when it reads one day after another.
         decoder.Decode(Write(Name, Bytes))
         Assert.Equal(Result, decoder.Decode(Name))
         Assert.Equal(86400, decoder.Get_Data().Count)
