@@ -3,7 +3,6 @@ Imports ValvoNix.mShare
 Imports QualaTia.尚未分類模組
 
 Partial Public Class Decoder
-    Implements System.IDisposable
 
     ''' <summary>
     ''' Fills the decoder's fields and Data from one download file. It returns "208" on every path,

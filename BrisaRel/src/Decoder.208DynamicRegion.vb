@@ -2,7 +2,6 @@ Imports ValvoNix
 Imports QualaTia
 Imports System.ComponentModel
 Partial Public Class Decoder
-    Implements IDisposable
     Public Function _208_Dynamic_Region_Decode_Process(ByVal filename As String, ByRef ErrorMsg As String) As String
         ' Slot n of the day is read below as Data.Item(n), so Data must start empty before the
         ' 172800 slots are appended.

@@ -2,7 +2,7 @@ Imports System.Text, System.Text.RegularExpressions
 Imports QualaTia
 Imports ValvoNix
 
-Partial Public Class Decoder : Implements IDisposable
+Partial Public Class Decoder
 
 #Region "內部方法"
 

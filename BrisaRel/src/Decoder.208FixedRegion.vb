@@ -3,7 +3,6 @@ Imports QualaTia
 Imports ValvoNix
 
 Partial Public Class Decoder
-    Implements IDisposable
 
 #Region "208Fixed_Region_Decode 定位解析(Fixed Region Decode)"
 

@@ -7,7 +7,6 @@ Imports QualaTia
 Imports System.Data
 
 Partial Public Class Decoder
-    Implements IDisposable
 
 #Region " 依區快(Block)編號解析至結構化資訊 "
     ''' <summary>

@@ -3,7 +3,7 @@ Imports QualaTia.尚未分類模組
 Imports ValvoNix
 Imports System.Threading.Thread
 Imports BrisaRel.Protocol208
-Partial Public Class Decoder : Implements IDisposable
+Partial Public Class Decoder
 #Region "屬性"
 #End Region
 #Region "方法"

@@ -4,7 +4,6 @@ Imports System.IO.File
 Imports ValvoNix.Share
 
 Partial Public Class Decoder
-    Implements IDisposable
 
 #Region "Move to Database"
     Public Function Old_Decode(filename As String) As String

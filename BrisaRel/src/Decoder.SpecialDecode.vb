@@ -1,7 +1,6 @@
 Imports QualaTia
 
 Partial Public Class Decoder
-    Implements IDisposable
 
     ''' <summary>
     ''' Decodes one day's recorder file into Data as exactly 86400 per-second items, in time order,
