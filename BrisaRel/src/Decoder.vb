@@ -6,7 +6,7 @@ Imports BrisaRel.Protocol208
 Imports NPOI.SS.UserModel
 Imports NPOI.HSSF.UserModel
 Imports NPOI.XSSF.UserModel
-Imports ValvoNix.Share
+Imports ValvoNix.mShare
 
 Partial Public Class Decoder : Implements IDisposable
    Protected disposed As Boolean = False
@@ -59,7 +59,7 @@ Partial Public Class Decoder : Implements IDisposable
       '先讀入檔案第一個Byte，判定為何種格式之電子秤資料檔案
       FileFirstByte = Hex(My.Computer.FileSystem.ReadAllBytes(filename)(0))
 
-      Select Case Hex(My.Computer.FileSystem.ReadAllBytes(filename)(0))
+      Select Case FileFirstByte
          Case "D0" 'New Format
             Return New_Decode(filename)
          Case "D7" 'Special Format Ex.D7728307D2EE03000000000000000000
@@ -71,7 +71,7 @@ Partial Public Class Decoder : Implements IDisposable
          Case "BB"
             Return _208_Dynamic_Region_Decode_Process(filename, "")
          Case Else
-            Return "※錯誤訊息(Error)：檔案內容的第一個byte為「" + Hex(My.Computer.FileSystem.ReadAllBytes(filename)(0)) + "」→檔案格式異常，因此無法解讀，請進一步確認檔案內容!"
+            Return "※錯誤訊息(Error)：檔案內容的第一個byte為「" + FileFirstByte + "」→檔案格式異常，因此無法解讀，請進一步確認檔案內容!"
       End Select
    End Function
    Function Decode(ByVal filename As String, ByRef ErrorMsg As String) As String
@@ -88,27 +88,19 @@ Partial Public Class Decoder : Implements IDisposable
    Function New_Decode(ByVal filename As String) As String
       Data.Clear()
       TmpData.Clear()
-      Dim content(Nothing) As Byte
-
-      content = My.Computer.FileSystem.ReadAllBytes(filename)
+      Dim content As Byte() = My.Computer.FileSystem.ReadAllBytes(filename)
       Dim Hex_value As String
       Dim Var_TmpData As String
       Dim i As Integer
       Dim Tmp_Item As New Item
-      Dim buffer(Nothing) As Byte
+      Dim buffer() As Byte
       Dim otherdriver As String
       Dim trueorfalse As Char
       Dim tmpspeed As Long
       Dim speedget As Boolean
       Dim speed As Short
       Dim tmprpm As Short
-      Dim configset As Short
-      Dim GPSset As Integer
-      Dim DST As Integer
-      Dim D2_JumpCount As Integer
-      Dim SecondSum As Integer
-      Dim RPM As Integer
-      Dim D4_Result As Integer
+      Dim D5_Result As Integer
       Dim ConfigData As Integer
       Dim tmptime As DateTime
       Dim SpeedSum As Long
@@ -118,19 +110,12 @@ Partial Public Class Decoder : Implements IDisposable
       Dim Lon As Long
       Dim Lan As Long
       Dim EveryNUM As Integer
-      Dim tmpFirstMondayDate As DateTime
       tmpspeed = 0
       tmprpm = 0
       EveryNUM = 0
-      tmpFirstMondayDate = "1980-09-19"
       trueorfalse = "A"
-      GPSset = 0
-      configset = 0
-      DST = 6
       speedget = False
-      D2_JumpCount = 0
-      RPM = 0
-      D4_Result = 0
+      D5_Result = 0
       SpeedSum = 0
       tmptime = "1970-01-01 08:00:00"
       ConfigData = 0
@@ -147,7 +132,6 @@ Partial Public Class Decoder : Implements IDisposable
                Case "D0"
                   ReDim buffer(39)
                   Array.Copy(content, index + 1, buffer, 0, 40)
-                  SecondSum = BitConverter.ToInt16(buffer, 0)
                   tmptime = tmptime.AddSeconds(BitConverter.ToInt32(buffer, 2))
                   Data_Date = Format(tmptime, "yyyy-MM-dd 00:00:00")
                   Dim SetIndex As Integer = DateDiff(DateInterval.Second, Data_Date, tmptime)
@@ -169,7 +153,6 @@ Partial Public Class Decoder : Implements IDisposable
                   End If
                   tmptime = tmptime.AddSeconds(-1)
 
-                  configset = BitConverter.ToInt16(buffer, 6)
                   Bus_ID = ""
 
                   For i = 0 To 9
@@ -221,16 +204,16 @@ Partial Public Class Decoder : Implements IDisposable
                      index = index + 12
                      Continue For
                   End If
-                  Dim tmpGPS As String
+                  Dim tmpDriver As String
                   If ReadTime Mod 1000 = 0 Then
                      ReDim buffer(11)
                      Array.Copy(content, index + 1, buffer, 0, 12)
-                     tmpGPS = BitConverter.ToString(buffer, 3, 1) & BitConverter.ToString(buffer, 2, 1) & BitConverter.ToString(buffer, 1, 1) & BitConverter.ToString(buffer, 0, 1)
-                     Dim row_value As DataRow() = Driver_Data.Select("Driver_ID = '" & tmpGPS & "'")
+                     tmpDriver = BitConverter.ToString(buffer, 3, 1) & BitConverter.ToString(buffer, 2, 1) & BitConverter.ToString(buffer, 1, 1) & BitConverter.ToString(buffer, 0, 1)
+                     Dim row_value As DataRow() = Driver_Data.Select("Driver_ID = '" & tmpDriver & "'")
                      If row_value.Length = 0 Then
                         Dim newrow As DataRow
                         newrow = Driver_Data.NewRow
-                        newrow(0) = tmpGPS
+                        newrow(0) = tmpDriver
                         Driver_Data.Rows.Add(newrow)
                      End If
                      ConfigData = buffer(4)
@@ -250,10 +233,10 @@ Partial Public Class Decoder : Implements IDisposable
                      Dim search_index As Integer = TmpData.BinarySearch(Format(tmptime, "yyyy-MM-dd HH:mm:ss"))
 
                      If search_index < 0 Then
-                        Tmp_Item = New Item(tmpGPS)
+                        Tmp_Item = New Item(tmpDriver)
                      Else
                         Tmp_Item = Data.Item(search_index)
-                        Tmp_Item.Driver_Num = tmpGPS
+                        Tmp_Item.Driver_Num = tmpDriver
                      End If
 
                      Var_TmpData = tmptime.ToString("yyyy-MM-dd HH:mm:ss")
@@ -294,17 +277,17 @@ Partial Public Class Decoder : Implements IDisposable
                   ReDim buffer(0)
 
                   Array.Copy(content, index + 1, buffer, 0, 1)
-                  D4_Result = buffer(0)
-                  If (D4_Result And &H10) > 0 Then
+                  D5_Result = buffer(0)
+                  If (D5_Result And &H10) > 0 Then
                      Tmp_Item.D8 = "1"
                   End If
-                  If (D4_Result And &H20) > 0 Then
+                  If (D5_Result And &H20) > 0 Then
                      Tmp_Item.D9 = "1"
                   End If
-                  If (D4_Result And &H40) > 0 Then
+                  If (D5_Result And &H40) > 0 Then
                      Tmp_Item.D10 = "1"
                   End If
-                  If (D4_Result And &H80) > 0 Then
+                  If (D5_Result And &H80) > 0 Then
                      Tmp_Item.D11 = "1"
                   End If
 
