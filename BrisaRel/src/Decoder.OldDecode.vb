@@ -19,14 +19,13 @@ Partial Public Class Decoder
         Dim GPS_Connect_State As Char = "A"c
         Dim Current_Item As New Item
         Dim Current_Driver As String = ""
-        Dim Unkonwn_Data_Count As Integer = 0
-        Dim W3_Speed As Short = 0
+        Dim Unknown_Data_Count As Integer = 0
+        Dim Filtered_Speed As Short = 0
         Dim Data_Date As Date
         Dim FC_Count As Integer = 0
         Dim State As Boolean = False
-        Dim Raw_data_type As Boolean = False
-        Dim Speedtmp As Integer = 0
-        Dim remski As Integer = 6
+        Dim Speed_Seeded As Integer = 0
+        Dim FC_End_Offset As Integer = 6
         Dim Lon As UInteger = 0
         Dim Lan As UInteger = 0
         Data_Date = "1980-09-19"
@@ -209,19 +208,19 @@ skip:
                         If Not State Then
                             ' This runs on the first FC record only and guesses the record
                             ' length from the bytes at offsets 6 and 7. If byte 6 is a tag
-                            ' value but byte 7 is not, remski is 5. Otherwise it is 6. remski
-                            ' is the offset of the record's last byte, so the record spans
-                            ' remski+1 bytes.
+                            ' value but byte 7 is not, FC_End_Offset is 5. Otherwise it is 6.
+                            ' FC_End_Offset is the offset of the record's last byte, so the
+                            ' record spans FC_End_Offset+1 bytes.
                             Select Case Hex(Raw_data_chr(i + 6))
                                 Case "F0", "F3", "F5", "F6", "F7", "F8", "F9", "FA", "FB", "FC", "FD", "FE"
                                     Select Case Hex(Raw_data_chr(i + 7))
                                         Case "F0", "F3", "F5", "F6", "F7", "F8", "F9", "FA", "FB", "FC", "FD", "FE"
-                                            remski = 6
+                                            FC_End_Offset = 6
                                         Case Else
-                                            remski = 5
+                                            FC_End_Offset = 5
                                     End Select
                                 Case Else
-                                    remski = 6
+                                    FC_End_Offset = 6
                             End Select
                             State = True
 
@@ -229,37 +228,37 @@ skip:
 
                         Try
                             Current_Item = New Item(Current_Driver)
-                            Dim Speed_mem As Integer = 50 * Raw_data_chr(i + 1)
+                            Dim RPM_Value As Integer = 50 * Raw_data_chr(i + 1)
                             ' Speed is 12 bits. The byte before the last gives the high eight
                             ' bits and the upper nibble of the last byte gives the low four.
                             ' For example, 0x03 then 0x25 gives 3*16+2 = 50, which is shown as
                             ' 5.0. The lower nibble of that last byte is the repeat count used
                             ' below.
-                            Dim Speed As Short = Raw_data_chr(i + remski - 1) * 16 + Raw_data_chr(i + remski) \ 16
+                            Dim Speed As Short = Raw_data_chr(i + FC_End_Offset - 1) * 16 + Raw_data_chr(i + FC_End_Offset) \ 16
                             Dim IO As Short = Raw_data_chr(i + 3)
                             ' RPM is 50 per count, so the byte spans 0 to 12750. Anything
                             ' above 5000 is stored as 0.
-                            If Speed_mem > 5000 Then
-                                Speed_mem = 0
+                            If RPM_Value > 5000 Then
+                                RPM_Value = 0
                             End If
                             ' The first FC record seeds the filter with its own reading.
-                            If Speedtmp = 0 Then
-                                W3_Speed = Speed
-                                Speedtmp = 1
+                            If Speed_Seeded = 0 Then
+                                Filtered_Speed = Speed
+                                Speed_Seeded = 1
                             End If
                             ' A reading 300 or more above the last accepted one keeps the
                             ' previous speed. Raw units are tenths, so 300 is 30.0. Drops are
                             ' always taken.
-                            If Val(Speed) - Val(W3_Speed) < 300 Then W3_Speed = Speed
-                            Current_Item.Speed = W3_Speed * 0.1
+                            If Val(Speed) - Val(Filtered_Speed) < 300 Then Filtered_Speed = Speed
+                            Current_Item.Speed = Filtered_Speed * 0.1
 
                             If Current_Item.Speed < 0.1 Then Current_Item.Speed = 0
 
                             ' Both sums add the raw tenths once per record row, so a speed of
                             ' 5.0 adds 50.
-                            Current_Sum_Speed = Current_Sum_Speed + W3_Speed
-                            Trip_Sum_Distance_Tmp = Trip_Sum_Distance_Tmp + W3_Speed
-                            Current_Item.RPM = Speed_mem
+                            Current_Sum_Speed = Current_Sum_Speed + Filtered_Speed
+                            Trip_Sum_Distance_Tmp = Trip_Sum_Distance_Tmp + Filtered_Speed
+                            Current_Item.RPM = RPM_Value
                             Current_Item.Total_Sum_Speed = Current_Sum_Speed
                             Current_Item.Lon = Lon
                             Current_Item.Lan = Lan
@@ -333,33 +332,16 @@ skip:
                             End If
 
                             Data.Add(Current_Item)
-                            Dim d0 As String = Current_Item.D0
-                            Dim d1 As String = Current_Item.D1
-                            Dim d2 As String = Current_Item.D2
-                            Dim d3 As String = Current_Item.D3
-                            Dim d4 As String = Current_Item.D4
-                            Dim d5 As String = Current_Item.D5
-                            Dim d6 As String = Current_Item.D6
-                            Dim d7 As String = Current_Item.D7
                             ' The lower nibble of the record's last byte adds 0 to 15 more
                             ' half-second rows. They repeat this record's inputs and position
                             ' with speed 0, so 0x25 adds 5 rows.
-                            For XeeC As Integer = 1 To Raw_data_chr(i + remski) Mod 16
-                                Dim Item_tmp As New Item
-                                Item_tmp = Current_Item
+                            For Repeat As Integer = 1 To Raw_data_chr(i + FC_End_Offset) Mod 16
+                                Dim Item_tmp As Item = Current_Item
                                 Item_tmp.Speed = 0
                                 Item_tmp.GPS_State = GPS_Connect_State
                                 Item_tmp.Lon = Lon
                                 Item_tmp.Lan = Lan
-                                Item_tmp.D0 = d0
-                                Item_tmp.D1 = d1
-                                Item_tmp.D2 = d2
-                                Item_tmp.D3 = d3
-                                Item_tmp.D4 = d4
-                                Item_tmp.D5 = d5
-                                Item_tmp.D6 = d6
-                                Item_tmp.D7 = d7
-                                Current_Item.RPM = Speed_mem
+                                Current_Item.RPM = RPM_Value
                                 Item_tmp.Total_Sum_Speed = Current_Sum_Speed
                                 Item_tmp.Trip_Sum_Speed = Trip_Sum_Distance_Tmp
                                 If Data.Count Mod 2 = 0 Then
@@ -375,7 +357,7 @@ skip:
                         Catch ex As Exception 'the first fc processing fail
                             Err_Msg = "Exception at " & i
                         End Try
-                        i = i + remski
+                        i = i + FC_End_Offset
 
                         count = count + 1
 
@@ -394,18 +376,18 @@ skip:
                         ' as wrong, so the other length is tried and the file is scanned
                         ' again.
                         If FC_Count < 5 Then
-                            Unkonwn_Data_Count = Unkonwn_Data_Count + 1
-                            If Unkonwn_Data_Count > 5 Then
+                            Unknown_Data_Count = Unknown_Data_Count + 1
+                            If Unknown_Data_Count > 5 Then
                                 If State Then
-                                    If remski = 5 Then
-                                        remski = 6
+                                    If FC_End_Offset = 5 Then
+                                        FC_End_Offset = 6
                                     Else
-                                        remski = 5
+                                        FC_End_Offset = 5
                                     End If
-                                    Unkonwn_Data_Count = 0
+                                    Unknown_Data_Count = 0
                                     ' This jumps back above the For, which starts i at 0
                                     ' again, with the rows and sums of the first pass dropped.
-                                    Data.Clear() : Current_Sum_Speed = 0 : Trip_Sum_Distance_Tmp = 0 : Speedtmp = 0
+                                    Data.Clear() : Current_Sum_Speed = 0 : Trip_Sum_Distance_Tmp = 0 : Speed_Seeded = 0
                                     GoTo skip
                                 End If
                             End If
@@ -444,9 +426,9 @@ skip:
         Loop
         ' The reported format follows the record length used last: 5 gives "101" and 6 gives
         ' "301".
-        If remski = 5 Then
+        If FC_End_Offset = 5 Then
             Return "101"
-        ElseIf remski = 6 Then
+        ElseIf FC_End_Offset = 6 Then
             Return "301"
         Else
             Return ""

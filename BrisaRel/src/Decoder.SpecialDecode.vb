@@ -14,13 +14,13 @@ Partial Public Class Decoder
         Dim iTmpData As Item
         Dim Byte_Pos As Long = 0 '每筆資料的每個Byte位置
 
-        Dim DateCha As DateTime
+        Dim Record_Time As DateTime
         Dim Date0 As DateTime = "1970-01-01 08:00:00"
         Dim Path, CarData As Array
         Dim Car As Array
 
         Dim History_End_Date As DateTime
-        Dim Earth_Circle As Integer
+        Dim Engine_RPM As Integer
         Dim B_Total_Distance As Int64 = 0
         Dim tmpRow As DataRow
 
@@ -33,9 +33,8 @@ Partial Public Class Decoder
         Dim tmp_Lon, tmp_Lan As Long
         Dim Che_Speed As Integer
         Dim buf_Che_Speed As Int16
-        Dim iEngine As Integer
         Dim D6_Value As String
-        Dim Dime As Integer
+        Dim Speed_Seeded As Integer
         Dim Now_Trip_State As Int64
 
         tmp_Lon = 0
@@ -43,8 +42,7 @@ Partial Public Class Decoder
         Now_Trip_State = 0
         iTmpData = Nothing
         buf_Che_Speed = 0
-        Dime = 0
-        iEngine = 0
+        Speed_Seeded = 0
 
         Driver_Data = New DataTable
         Driver_Data.Columns.Add("Driver_ID")
@@ -73,9 +71,8 @@ Partial Public Class Decoder
                         ' Fewer than 31 remaining bytes makes this throw; the catch logs it and
                         ' scanning continues.
                         Array.Copy(Files, Byte_Pos + 1, tmpAry, 0, 0 + 31)
-                        iEngine = BitConverter.ToInt16(tmpAry, 0)
-                        DateCha = Date0.AddSeconds(BitConverter.ToInt32(tmpAry, 2))
-                        History_End_Date = DateTime.Parse(Format(DateCha, "yyyy-MM-dd 00:00:00"))
+                        Record_Time = Date0.AddSeconds(BitConverter.ToInt32(tmpAry, 2))
+                        History_End_Date = DateTime.Parse(Format(Record_Time, "yyyy-MM-dd 00:00:00"))
                         ' Records dated on a different day than the file name are dropped, so Data
                         ' only holds seconds of Data_Date.
                         If (History_End_Date <> Data_Date) Then Byte_Pos += 31 : GoTo Err_Jump
@@ -85,8 +82,8 @@ Partial Public Class Decoder
                         ' The four ID bytes are joined in reverse order as hex. Example: bytes
                         ' 10..13 = 01 02 03 04 give "04030201".
                         driver_id = BitConverter.ToString(tmpAry, 13, 1) & BitConverter.ToString(tmpAry, 12, 1) & BitConverter.ToString(tmpAry, 11, 1) & BitConverter.ToString(tmpAry, 10, 1)
-                        Dim pk_Jump_dataRows As DataRow() = Driver_Data.Select("Driver_ID = '" & driver_id & "'")
-                        If pk_Jump_dataRows.Length = 0 Then
+                        Dim Driver_Rows As DataRow() = Driver_Data.Select("Driver_ID = '" & driver_id & "'")
+                        If Driver_Rows.Length = 0 Then
                             tmpRow = Driver_Data.NewRow
                             tmpRow.Item(0) = driver_id
                             Driver_Data.Rows.Add(tmpRow)
@@ -102,18 +99,18 @@ Partial Public Class Decoder
                         Che_Speed = Val(tmpAry(24).ToString)
                         If Che_Speed > Speed_Limit Then Che_Speed = Speed_Limit
                         If Che_Speed < 0 Then Che_Speed = 0
-                        If Dime = 0 Then
+                        If Speed_Seeded = 0 Then
                             buf_Che_Speed = Che_Speed
-                            Dime = 1
+                            Speed_Seeded = 1
                         End If
                         ' A rise of 30 or more over the last accepted speed is ignored and the
                         ' previous speed kept; falls are always accepted. Example: previous 20,
                         ' new 55 keeps 20.
                         If Val(Che_Speed) - Val(buf_Che_Speed) < 30 Then buf_Che_Speed = Che_Speed
                         ' Example: a raw value of 40 gives 2000.
-                        Earth_Circle = Val(tmpAry(25).ToString) * 50
-                        If Earth_Circle > RPM_Limit Then Earth_Circle = RPM_Limit
-                        If Earth_Circle < 0 Then Earth_Circle = 0
+                        Engine_RPM = Val(tmpAry(25).ToString) * 50
+                        If Engine_RPM > RPM_Limit Then Engine_RPM = RPM_Limit
+                        If Engine_RPM < 0 Then Engine_RPM = 0
                         D6_Buf = tmpAry(26)
                         ' Renders the byte as eight binary digits, highest bit first. Example: 5
                         ' gives "00000101", so Substring(0,1) is bit 7 and Substring(7,1) is bit
@@ -132,12 +129,10 @@ Partial Public Class Decoder
                         ' While D0 is "0" the trip base follows the total, so trip distance stays
                         ' 0 and counts from the last such record.
                         If iTmpData.D0 = "0" Then Now_Trip_State = B_Total_Distance
-                        Dim PreVal2 As String = ""
-                        PreVal2 = DateCha.ToString("yyyy-MM-dd HH:mm:ss.0")
-                        iTmpData.Date_Time = PreVal2
+                        iTmpData.Date_Time = Record_Time.ToString("yyyy-MM-dd HH:mm:ss.0")
                         iTmpData.State = "Null"
                         iTmpData.Speed = buf_Che_Speed
-                        iTmpData.RPM = Earth_Circle
+                        iTmpData.RPM = Engine_RPM
                         iTmpData.Total_Sum_Speed = B_Total_Distance
                         iTmpData.Trip_Sum_Speed = B_Total_Distance - Now_Trip_State
                         iTmpData.Lon = tmp_Lon
@@ -148,7 +143,7 @@ Partial Public Class Decoder
                         Byte_Pos += 31
                 End Select
             Catch ex As Exception
-                Err_Msg = "檔案「" & filename & "」分析D7資料(時間：" & DateCha.ToString("yyyy-MM-dd HH:mm:ss") & ")發生異常：" & ex.Message
+                Err_Msg = "檔案「" & filename & "」分析D7資料(時間：" & Record_Time.ToString("yyyy-MM-dd HH:mm:ss") & ")發生異常：" & ex.Message
                 LogInfo.Add_Log_Decode(Err_Msg)
             End Try
 Err_Jump:
