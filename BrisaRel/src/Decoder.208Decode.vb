@@ -19,62 +19,44 @@ Partial Public Class Decoder
         ' IndexOutOfRangeException, which the outer Catch handles.
         Dim bytes() As Byte
 
-        Dim QueryRows As Integer = 0
-        Dim LastEndDate As DateTime
-        Dim Preitem As New Item
-        Dim LastSaveTime_Decode As Long = 0
-        Dim LastSaveTime As Long = 0
         Dim bytesIndex As Long = 0
-        Dim LogMsg As String = ""
-        Dim PreItemLast As Long = 0
-        Dim FullTimeStandard As Date = "1980-09-19"
-        Dim LastValidValue As Char = "A"c
-        Dim ValidValue As Long = 0
-        Dim LastValidValue_Decode As Long = 0
-        Dim ValidValue_Decode As Long = 0
-        Dim colSplit1() As String
-
-        Dim DotSplit() As String
         Dim UnderScoreSplit() As String
 
-        Dim tmpReadingSize As Integer
-        Dim foundIndex As Integer = 0
-        Dim foundIndex1 As Integer = 0
-        Dim SecIndex As Integer = 0
-        Dim ValidStart As Date = "1970-01-01 08:00:00"
+        Dim PathSplit() As String
+        Dim DotSplit() As String
+
+        Dim tmpSpeed As Integer
         Dim FileHeader As Integer
-        Dim FileHeaderLen As String
-        Dim SerialNo As String
-        Dim SerialNoLen As Integer
-        Dim VersionNum As String
-        Dim VersionNumLet As String
-        Dim ManufacturerInfo As String
-        Dim TechnologyInfo As String
-        Dim TechnologyInfoLen As String
-        Dim IDLen As String
-        Dim ActivityTypeReserve As String
-        Dim ActivityType As String
-        Dim ActivityTypeLen As String
-        Dim PositionInfoReserve As String
-        Dim Position As String
-        Dim PositionLen As String
-        Dim PositionSetatus As String
+        Dim Block1_Code As String
+        Dim Block1_Name As String
+        Dim Block1_Length As Integer
+        Dim Block2_Code As String
+        Dim Block2_Name As String
+        Dim Block2_Length As Integer
+        Dim Block3_Code As String
+        Dim Block3_Name As String
+        Dim Block3_Length As Integer
+        Dim Block4_Code As String
+        Dim Block4_Name As String
+        Dim Block4_Length As Integer
+        Dim Block5_Code As String
+        Dim Block5_Name As String
+        Dim Block5_Length As Integer
+        Dim PositionStatus As String
 
         Driver_Data = New DataTable
         Driver_Data.Columns.Add("Driver_ID")
 
-        Dim nowtime As DateTime = Now
-
         ' The value comes from the last path part, the text before its first ".", and the third
         ' "_" field when there are exactly three. Example: "X_Y_ABC123.bin" gives "ABC123". Both
         ' values are overwritten by the plate number once block three is read.
-        DotSplit = Split(filename, "\")
-        UnderScoreSplit = Split(DotSplit(DotSplit.Length - 1).ToString(), ".")
-        colSplit1 = Split(UnderScoreSplit(0).ToString(), "_")
+        PathSplit = Split(filename, "\")
+        DotSplit = Split(PathSplit(PathSplit.Length - 1).ToString(), ".")
+        UnderScoreSplit = Split(DotSplit(0).ToString(), "_")
 
-        If colSplit1.Length = 3 Then
-            Bus_ID = colSplit1(2).ToString()
-            Car_Engine = colSplit1(2).ToString()
+        If UnderScoreSplit.Length = 3 Then
+            Bus_ID = UnderScoreSplit(2).ToString()
+            Car_Engine = UnderScoreSplit(2).ToString()
         Else
             Bus_ID = "------"
             Car_Engine = "------"
@@ -99,19 +81,17 @@ Partial Public Class Decoder
             ' 檔案標頭
             FileHeader = ByteToInt32(bytes, bytesIndex, 2)
             bytesIndex += 2
-            ' 標頭長度
-            FileHeaderLen = Hex(bytes(bytesIndex))
+            ' Each block header is a 1-byte code, an 18-byte name and a 4-byte declared length.
+            Block1_Code = Hex(bytes(bytesIndex))
             bytesIndex += 1
-            ' 序號
-            SerialNo = ByteToASCII(bytes, bytesIndex, 18)
+            Block1_Name = ByteToASCII(bytes, bytesIndex, 18)
             bytesIndex += 18
-            ' 資料序號長度
-            SerialNoLen = ByteToInt32(bytes, bytesIndex, 4)
+            Block1_Length = ByteToInt32(bytes, bytesIndex, 4)
             bytesIndex += 4
 
             ' The declared length is compared with the whole file size, not with the bytes
             ' remaining.
-            If SerialNoLen > bytes.Length Then
+            If Block1_Length > bytes.Length Then
                 QualaTia.尚未分類模組.LogInfo.Add_Log_Decode("[檔案解析異常]：資料區塊一(事件及故障資料)資料長度超出檔案長度!")
                 ErrorMsg = "[檔案解析異常]：資料區塊一(事件及故障資料)資料長度超出檔案長度!"
                 Return "208"
@@ -127,7 +107,7 @@ Partial Public Class Decoder
             ' Records are read only when the declared length is at least 2. The declared length
             ' never moves bytesIndex, so where the next block starts depends only on the counts
             ' and record sizes read here.
-            If SerialNoLen >= FaultDataLen Then
+            If Block1_Length >= FaultDataLen Then
                 '故障次數
                 Fault_Count = Convert.ToInt32(Hex(bytes(bytesIndex)), 16)
                 bytesIndex += (1)
@@ -196,14 +176,13 @@ Partial Public Class Decoder
 
             '=======資料區塊二=========
             '一般參數(車速相關)
-            VersionNum = Hex(bytes(bytesIndex))
+            Block2_Code = Hex(bytes(bytesIndex))
             bytesIndex += 1
-            VersionNumLet = ByteToASCII(bytes, bytesIndex, 18)
+            Block2_Name = ByteToASCII(bytes, bytesIndex, 18)
             bytesIndex += 18
-            ManufacturerInfo = ByteToInt32(bytes, bytesIndex, 4).ToString()
+            Block2_Length = ByteToInt32(bytes, bytesIndex, 4)
             bytesIndex += 4
-            ' ManufacturerInfo holds block two's declared 4-byte length.
-            If CDbl(ManufacturerInfo) > bytes.Length Then
+            If Block2_Length > bytes.Length Then
                 QualaTia.尚未分類模組.LogInfo.Add_Log_Decode("[檔案解析異常]：資料區塊二(詳細車速資料)資料長度超出檔案長度!")
                 ErrorMsg = "[檔案解析異常]：資料區塊二(詳細車速資料)資料長度超出檔案長度!"
                 Return "208"
@@ -212,7 +191,7 @@ Partial Public Class Decoder
             Speed_Count = 0
             listSpeed_Data = New BindingList(Of Speed_Data)
 
-            If CDbl(ManufacturerInfo) >= SpeedDataLen Then
+            If Block2_Length >= SpeedDataLen Then
                 Speed_Count = ByteToInt32(bytes, bytesIndex, 2)
                 bytesIndex += (2)
 
@@ -220,15 +199,15 @@ Partial Public Class Decoder
                 ' two per second over 60 s. Example: Speed_Count 3 takes 381 bytes after the
                 ' 2-byte count.
                 For i As Integer = 0 To Speed_Count - 1
-                    Dim cSpeed_DataToday_GV_Data As String = ByteToBCD_Date(bytes, bytesIndex, 7)
+                    Dim sStartDateTime As String = ByteToBCD_Date(bytes, bytesIndex, 7)
                     bytesIndex += (7)
 
-                    Dim sSpeed_Data As New Speed_Data(cSpeed_DataToday_GV_Data)
+                    Dim sSpeed_Data As New Speed_Data(sStartDateTime)
 
                     Dim itemp As Integer = 0
                     Do While itemp <= 119
-                        tmpReadingSize = Convert.ToInt32(Hex(bytes(bytesIndex)), 16)
-                        sSpeed_Data.Speed.Add(tmpReadingSize)
+                        tmpSpeed = Convert.ToInt32(Hex(bytes(bytesIndex)), 16)
+                        sSpeed_Data.Speed.Add(tmpSpeed)
                         bytesIndex += (1)
                         itemp += 1
                     Loop
@@ -239,13 +218,13 @@ Partial Public Class Decoder
 
             '=======資料區塊三========
             '技術資料
-            TechnologyInfo = Hex(bytes(bytesIndex))
+            Block3_Code = Hex(bytes(bytesIndex))
             bytesIndex += 1
-            IDLen = ByteToASCII(bytes, bytesIndex, 18)
+            Block3_Name = ByteToASCII(bytes, bytesIndex, 18)
             bytesIndex += 18
-            TechnologyInfoLen = ByteToInt32(bytes, bytesIndex, 4).ToString()
+            Block3_Length = ByteToInt32(bytes, bytesIndex, 4)
             bytesIndex += 4
-            If CDbl(TechnologyInfoLen) > bytes.Length Then
+            If Block3_Length > bytes.Length Then
                 QualaTia.尚未分類模組.LogInfo.Add_Log_Decode("[檔案解析異常]：資料區塊三(技術資料)資料長度超出檔案長度!")
                 ErrorMsg = "[檔案解析異常]：資料區塊三(技術資料)資料長度超出檔案長度!"
                 Return "208"
@@ -295,7 +274,7 @@ Partial Public Class Decoder
             ' 125 is the fixed fields above (36+36+8+4+7+4+8+17 = 120) plus the four counts
             ' (2+1+1+1). The fixed fields are read even when the length is smaller; only the lists
             ' depend on this test.
-            If CDbl(TechnologyInfoLen) >= TechnologyDataLen Then
+            If Block3_Length >= TechnologyDataLen Then
 
                 '校正次數
                 Correction_Count = ByteToInt32(bytes, bytesIndex, 2)
@@ -382,15 +361,13 @@ Partial Public Class Decoder
 
             '=======資料區塊四========
             '駕駛活動類型資料
-            ActivityTypeReserve = Hex(bytes(bytesIndex))
+            Block4_Code = Hex(bytes(bytesIndex))
             bytesIndex += 1
-            ActivityTypeLen = ByteToASCII(bytes, bytesIndex, 18)
+            Block4_Name = ByteToASCII(bytes, bytesIndex, 18)
             bytesIndex += 18
-            ' ActivityType holds block four's declared length, and ActivityTypeLen holds the 18
-            ' ASCII bytes.
-            ActivityType = ByteToInt32(bytes, bytesIndex, 4).ToString()
+            Block4_Length = ByteToInt32(bytes, bytesIndex, 4)
             bytesIndex += 4
-            If CDbl(ActivityType) > bytes.Length Then
+            If Block4_Length > bytes.Length Then
                 QualaTia.尚未分類模組.LogInfo.Add_Log_Decode("[檔案解析異常]：資料區塊四(駕駛活動類型資料)資料長度超出檔案長度!")
                 ErrorMsg = "[檔案解析異常]：資料區塊四(駕駛活動類型資料)資料長度超出檔案長度!"
                 Return "208"
@@ -399,38 +376,38 @@ Partial Public Class Decoder
             Activity_Type_Change_Count = 0
             listActivity_Type_Change_Data = New List(Of Activity_Type_Change_Data)
 
-            If CDbl(ActivityType) >= DrivingActivityTypeDataLen Then
+            If Block4_Length >= DrivingActivityTypeDataLen Then
                 Activity_Type_Change_Count = ByteToInt32(bytes, bytesIndex, 2)
                 bytesIndex += (2)
                 ' Each change record is 26 bytes: an 18-byte ID, a 1-byte type and a 7-byte BCD
                 ' time.
                 For i = 0 To Activity_Type_Change_Count - 1
-                    Dim aSpeed_Data As New Activity_Type_Change_Data
+                    Dim sActivity_Type_Change_Data As New Activity_Type_Change_Data
 
                     ' The 18-byte field is converted to hex and the 8 characters from offset 28
                     ' are kept. With two hex digits per byte, that is the field's last four bytes.
-                    aSpeed_Data.Driver_Name = ByteToHex_FillZero(bytes, bytesIndex, 18).Substring(28, 8)
+                    sActivity_Type_Change_Data.Driver_Name = ByteToHex_FillZero(bytes, bytesIndex, 18).Substring(28, 8)
                     bytesIndex += (18)
 
-                    aSpeed_Data.After_Change_Activity_Type = ByteToInt32(bytes, bytesIndex, 1)
+                    sActivity_Type_Change_Data.After_Change_Activity_Type = ByteToInt32(bytes, bytesIndex, 1)
 
                     ' This test must stay before the mapping loop below, which replaces the raw
                     ' code with its text. Driver_Data gets each driver ID with raw type "1"
                     ' exactly once.
-                    If aSpeed_Data.After_Change_Activity_Type = "1" Then
-                        Dim selectrow() As DataRow = Driver_Data.Select("Driver_ID = '" + aSpeed_Data.Driver_Name + "'")
+                    If sActivity_Type_Change_Data.After_Change_Activity_Type = "1" Then
+                        Dim selectrow() As DataRow = Driver_Data.Select("Driver_ID = '" + sActivity_Type_Change_Data.Driver_Name + "'")
                         If selectrow.Length = 0 Then
-                            Dim mailRow As DataRow = Driver_Data.NewRow()
-                            mailRow(0) = aSpeed_Data.Driver_Name
-                            Driver_Data.Rows.Add(mailRow)
+                            Dim newRow As DataRow = Driver_Data.NewRow()
+                            newRow(0) = sActivity_Type_Change_Data.Driver_Name
+                            Driver_Data.Rows.Add(newRow)
                         End If
                     End If
 
                     If Not ListActivityTypeMsg Is Nothing Then
                         For j = 0 To ListActivityTypeMsg.Count - 1 Step 1
                             If Not String.IsNullOrEmpty(ListActivityTypeMsg(j).Code) Then
-                                If ListActivityTypeMsg(j).Code = aSpeed_Data.After_Change_Activity_Type Then
-                                    aSpeed_Data.After_Change_Activity_Type = ListActivityTypeMsg(j).ErrorMsg
+                                If ListActivityTypeMsg(j).Code = sActivity_Type_Change_Data.After_Change_Activity_Type Then
+                                    sActivity_Type_Change_Data.After_Change_Activity_Type = ListActivityTypeMsg(j).ErrorMsg
                                     Exit For
                                 End If
                             End If
@@ -439,23 +416,22 @@ Partial Public Class Decoder
 
                     bytesIndex += (1)
 
-                    aSpeed_Data.Activity_Type_Change_DateTime = ByteToBCD_Date(bytes, bytesIndex, 7)
+                    sActivity_Type_Change_Data.Activity_Type_Change_DateTime = ByteToBCD_Date(bytes, bytesIndex, 7)
                     bytesIndex += (7)
 
-                    listActivity_Type_Change_Data.Add(aSpeed_Data)
+                    listActivity_Type_Change_Data.Add(sActivity_Type_Change_Data)
                 Next
             End If
 
             '=======資料區塊五========
             '定位資料
-            PositionInfoReserve = Hex(bytes(bytesIndex))
+            Block5_Code = Hex(bytes(bytesIndex))
             bytesIndex += 1
-            PositionLen = ByteToASCII(bytes, bytesIndex, 18)
+            Block5_Name = ByteToASCII(bytes, bytesIndex, 18)
             bytesIndex += 18
-            ' Position holds block five's declared length.
-            Position = ByteToInt32(bytes, bytesIndex, 4).ToString()
+            Block5_Length = ByteToInt32(bytes, bytesIndex, 4)
             bytesIndex += 4
-            If CDbl(Position) > bytes.Length Then
+            If Block5_Length > bytes.Length Then
                 QualaTia.尚未分類模組.LogInfo.Add_Log_Decode("[檔案解析異常]：資料區塊五(定位資料)資料長度超出檔案長度!")
                 ErrorMsg = "[檔案解析異常]：資料區塊五(定位資料)資料長度超出檔案長度!"
                 Return "208"
@@ -464,17 +440,17 @@ Partial Public Class Decoder
             Position_Count = 0
             listPosition_Data = New List(Of Position_Data)
 
-            If CDbl(Position) >= PositionInfoDataLen Then
+            If Block5_Length >= PositionInfoDataLen Then
                 Position_Count = ByteToInt32(bytes, bytesIndex, 2)
                 bytesIndex += (2)
 
                 ' Each record is 667 bytes: a 7-byte start plus 60 entries of 11 bytes, one per
                 ' second. Each entry holds 2+2 longitude, 2+2 latitude, 2 altitude and 1 speed.
                 For i = 0 To Position_Count - 1
-                    Dim Minute_Position_ As New Position_Data
+                    Dim sPosition_Data As New Position_Data
 
                     '每分鐘開始時間
-                    Minute_Position_.StartDateTime = ByteToBCD_Date(bytes, bytesIndex, 7)
+                    sPosition_Data.StartDateTime = ByteToBCD_Date(bytes, bytesIndex, 7)
                     bytesIndex += 7
 
                     '每分鐘開始資料
@@ -512,31 +488,31 @@ Partial Public Class Decoder
 
                         listMinute_Position_Data.Add(tmpMinute_Position_Data)
                     Next
-                    Minute_Position_.ListMinute_Position_Data = listMinute_Position_Data
+                    sPosition_Data.ListMinute_Position_Data = listMinute_Position_Data
 
-                    listPosition_Data.Add(Minute_Position_)
+                    listPosition_Data.Add(sPosition_Data)
                 Next
             End If
 
 
             '=======資料區塊六========
-            Dim OtherExpansion As String
+            Dim Block6_Code As String
 
             ' This byte is only peeked. If it is not 5, bytesIndex stays put and the same byte is
-            ' read below as PositionSetatus.
-            OtherExpansion = Hex(bytes(bytesIndex))
+            ' read below as PositionStatus.
+            Block6_Code = Hex(bytes(bytesIndex))
 
-            If OtherExpansion = "5" Then
+            If Block6_Code = "5" Then
 
                 '其他擴充資料
-                Dim OtherExpansionLen As String
-                Dim OtherExpansionDataLen As String
+                Dim Block6_Name As String
+                Dim Block6_Length As Integer
                 bytesIndex += 1
-                OtherExpansionLen = ByteToASCII(bytes, bytesIndex, 18)
+                Block6_Name = ByteToASCII(bytes, bytesIndex, 18)
                 bytesIndex += 18
-                OtherExpansionDataLen = ByteToInt32(bytes, bytesIndex, 4).ToString()
+                Block6_Length = ByteToInt32(bytes, bytesIndex, 4)
                 bytesIndex += 4
-                If CDbl(OtherExpansionDataLen) > bytes.Length Then
+                If Block6_Length > bytes.Length Then
                     QualaTia.尚未分類模組.LogInfo.Add_Log_Decode("[檔案解析異常]：資料區塊六(其他擴充資料)資料長度超出檔案長度!")
                     ErrorMsg = "[檔案解析異常]：資料區塊六(其他擴充資料)資料長度超出檔案長度!"
                     Return "208"
@@ -545,7 +521,7 @@ Partial Public Class Decoder
                 Other_Expansion_Count = 0
                 listOther_Expansion_Data = New BindingList(Of Other_Expansion_Data)
 
-                If CDbl(OtherExpansionDataLen) >= ExtensionDataLen Then
+                If Block6_Length >= ExtensionDataLen Then
                     Other_Expansion_Count = ByteToInt32(bytes, bytesIndex, 2)
                     bytesIndex += (2)
 
@@ -573,7 +549,7 @@ Partial Public Class Decoder
             End If
 
             '定位狀態
-            PositionSetatus = Hex(bytes(bytesIndex))
+            PositionStatus = Hex(bytes(bytesIndex))
             bytesIndex += 1
 
             '取出車速資料區塊起始時間
@@ -629,9 +605,7 @@ Partial Public Class Decoder
                 '非AP9駕駛狀態
                 '第一筆資料，直接加入
                 If String.IsNullOrEmpty(tmpActivityName) Then
-                    Dim aSpeed_Data As New Activity_Type_Change_Data
-                    aSpeed_Data = nowIncludeListActivity_Type_Change_Data(i)
-                    nowIncludeListActivity_Type_Change_Data_noAC9.Add(aSpeed_Data)
+                    nowIncludeListActivity_Type_Change_Data_noAC9.Add(nowIncludeListActivity_Type_Change_Data(i))
                     tmpActivityName = nowIncludeListActivity_Type_Change_Data(i).Driver_Name
                 End If
                 'AP9資料
@@ -640,9 +614,7 @@ Partial Public Class Decoder
 
                     If tmpActivityName <> nowIncludeListActivity_Type_Change_Data(i).Driver_Name Then
 
-                        Dim aSpeed_Data As New Activity_Type_Change_Data
-                        aSpeed_Data = nowIncludeListActivity_Type_Change_Data(i)
-                        nowIncludeListActivity_Type_Change_Data_noAC9.Add(aSpeed_Data)
+                        nowIncludeListActivity_Type_Change_Data_noAC9.Add(nowIncludeListActivity_Type_Change_Data(i))
                         tmpActivityName = nowIncludeListActivity_Type_Change_Data(i).Driver_Name
                         Continue For
                     End If
@@ -651,23 +623,23 @@ Partial Public Class Decoder
 
 
             '計算資料為整天的?
-            Dim fi_Time_end As DateTime = Now
+            Dim Slot_Loop_Start As DateTime = Now
 
 
             LogInfo.Add_Log_Decode("產生[208車機]的[行車曲線圖]需要的每0.5秒一筆資料~開始~")
-            ' 172,800 half-second slots cover 24 hours (86,400 s × 2), and currentSeconds counts
+            ' 172,800 half-second slots cover 24 hours (86,400 s × 2), and currentSlot counts
             ' half-seconds. Slot k starts at midnight plus k × 500 ms; for example, slot 3 is
             ' 00:00:01.500.
-            For currentSeconds = 0 To 172799
+            For currentSlot = 0 To 172799
                 '每秒初始化
                 thisItem1 = New Item
                 ' The .fff part keeps .000 or .500, so the two slots of one second have different
                 ' texts.
-                thisItem1.Date_Time = Format(mData_Date.AddMilliseconds(currentSeconds * 500), "yyyy/MM/dd HH:mm:ss.fff")
+                thisItem1.Date_Time = Format(mData_Date.AddMilliseconds(currentSlot * 500), "yyyy/MM/dd HH:mm:ss.fff")
 
                 ' Without block six or its records, Total_Sum_Speed is never set here and keeps
                 ' Item's default.
-                If OtherExpansion = "5" AndAlso listOther_Expansion_Data.Count > 0 Then
+                If Block6_Code = "5" AndAlso listOther_Expansion_Data.Count > 0 Then
                     Dim ExpansionData As Date
                     Dim UnTilExpansionData As Date
                     Dim NextExpansionData As Date
@@ -677,17 +649,17 @@ Partial Public Class Decoder
                     '有一筆資料早於多筆資料之後
                     '如果listOther_Expansion_Data已經存取到第最後一筆資料是 刪除該筆資料之後的Totalmileage數值 使用listOther_Expansion_Data集合內最後一筆資料起始時間為起始時間(combineStartDatetime)
 
-                    '1. 當這一秒的資料(每秒) combineStartDatetime 和 listOther_Expansion_Data集合內起始時間第一筆(TotalMileage順序的第一筆)Sdatetime 先比較  finish
+                    '1. 當這一秒的資料(每秒) combineStartDatetime 和 listOther_Expansion_Data集合內起始時間第一筆(TotalMileage順序的第一筆)Sdatetime 先比較
                     '2. 如果這一秒的資料(每秒) combineStartDatetime > listOther_Expansion_Data集合內起始時間第一筆(TotalMileage順序的第一筆)Sdatetime 
-                    '   進行 combineStartDatetime 與 (listOther_Expansion_Data集合內起始時間第一筆(TotalMileage順序的第一筆) + listOther_Expansion_Data集合內起始時間第二筆(TotalMileage順序的第二筆))/2 Sdatetime 做比較 finish
-                    '才將對應的第一筆數值存到對象數值陣列內 finish
-                    '才將對應listOther_Expansion_Data集合內起始時間第一筆(TotalMileage順序的第一筆) + listOther_Expansion_Data集合內起始時間第二筆TotalMileage第一筆資料起始時間與listOther_Expansion_Data集合內起始時間第二筆)/2 存到對象數值陣列內 finish
+                    '   進行 combineStartDatetime 與 (listOther_Expansion_Data集合內起始時間第一筆(TotalMileage順序的第一筆) + listOther_Expansion_Data集合內起始時間第二筆(TotalMileage順序的第二筆))/2 Sdatetime 做比較
+                    '才將對應的第一筆數值存到對象數值陣列內
+                    '才將對應listOther_Expansion_Data集合內起始時間第一筆(TotalMileage順序的第一筆) + listOther_Expansion_Data集合內起始時間第二筆TotalMileage第一筆資料起始時間與listOther_Expansion_Data集合內起始時間第二筆)/2 存到對象數值陣列內
 
-                    '才將對應listOther_Expansion_Data集合內起始時間第二筆 與 listOther_Expansion_Data集合內起始時間第三筆/2 TotalMileage存到對象數值陣列內 finish
-                    '下一組listOther_Expansion_Data集合內起始時間第三筆 與 listOther_Expansion_Data集合內起始時間第四筆/2 TotalMileage存到對象數值陣列內 finish
-                    'combineStartDatetime開始時間 > 最後一組listOther_Expansion_Data集合內起始時間第n筆 > 結束時間則使用最後一組listOther_Expansion_Data集合內起始時間第n筆的TotalMileage finish
+                    '才將對應listOther_Expansion_Data集合內起始時間第二筆 與 listOther_Expansion_Data集合內起始時間第三筆/2 TotalMileage存到對象數值陣列內
+                    '下一組listOther_Expansion_Data集合內起始時間第三筆 與 listOther_Expansion_Data集合內起始時間第四筆/2 TotalMileage存到對象數值陣列內
+                    'combineStartDatetime開始時間 > 最後一組listOther_Expansion_Data集合內起始時間第n筆 > 結束時間則使用最後一組listOther_Expansion_Data集合內起始時間第n筆的TotalMileage
 
-                    ExpansionData = DateTime.Parse(mData_Date.AddMilliseconds(currentSeconds * 500))
+                    ExpansionData = DateTime.Parse(mData_Date.AddMilliseconds(currentSlot * 500))
                     Do
                         ' Expansionindex lives outside the slot loop and only moves forward. The
                         ' 172,800 slots thus take one pass over the records, which holds only if
@@ -761,7 +733,7 @@ Partial Public Class Decoder
                     Dim tmpActivity_Type_Change_Data As Activity_Type_Change_Data
                     ' As with mileage, converting through text drops the 500 ms, so both slots of
                     ' a second get the same driver.
-                    EventTime = DateTime.Parse(mData_Date.AddMilliseconds(currentSeconds * 500))
+                    EventTime = DateTime.Parse(mData_Date.AddMilliseconds(currentSlot * 500))
                     ' Activityindex is also forward-only across slots, so the kept changes must be
                     ' in time order.
                     Do
@@ -813,9 +785,9 @@ Partial Public Class Decoder
                 '將thisItem1的以上資料放入Data內
                 Data.Add(thisItem1)
             Next
-            Dim fi_Time_end0 As DateTime = Now
+            Dim Slot_Loop_End As DateTime = Now
             ' Elapsed whole seconds of the slot loop, used only for the log line.
-            Dim NowSeconds As Integer = DateDiff(DateInterval.Second, fi_Time_end, fi_Time_end0)
+            Dim NowSeconds As Integer = DateDiff(DateInterval.Second, Slot_Loop_Start, Slot_Loop_End)
 
 
             LogInfo.Add_Log_Decode("產生[208車機]的[行車曲線圖]需要的每0.5秒一筆資料~完成~")
@@ -846,14 +818,12 @@ Partial Public Class Decoder
                                     ' Readings outside the chart day are dropped without a
                                     ' message.
                                     If Diff > -1 AndAlso Diff < 172800 Then
-                                        thisItem1 = New Item
                                         ' The Item is read out, changed and stored back. The
                                         ' write-back keeps the change whether Item is a class or a
                                         ' structure.
                                         thisItem1 = Data(Diff)
                                         thisItem1.Speed = listSpeed_Data(i).Speed(j)
                                         Data(Diff) = thisItem1
-                                        thisItem1 = New Item
                                     Else
                                         '不是此次行車紀錄時間內的資料
                                     End If
@@ -871,11 +841,9 @@ Partial Public Class Decoder
                                     Diff = Diff * 2 + 1
 
                                     If Diff > -1 AndAlso Diff < 172800 Then
-                                        thisItem1 = New Item
                                         thisItem1 = Data(Diff)
                                         thisItem1.Speed = listSpeed_Data(i).Speed(j)
                                         Data(Diff) = thisItem1
-                                        thisItem1 = New Item
                                     Else
                                         '不是此次行車紀錄時間內的資料
                                     End If
@@ -892,7 +860,7 @@ Partial Public Class Decoder
             '******************************速度********************************
 
             '******************************總里程********************************
-            If OtherExpansion = "5" Then
+            If Block6_Code = "5" Then
                 Dim tmpDateTime As DateTime = DateTime.Parse(mData_Date)
 
                 '********************將列表中的資料利用每秒資料的集合來秒放入速度集合內********************
@@ -913,7 +881,6 @@ Partial Public Class Decoder
                                     SpeedTime = DateTime.Parse(startTime.AddMilliseconds(j * 500))
                                     Diff = SpeedTime.Subtract(tmpDateTime).TotalSeconds
                                     If Diff > -1 AndAlso Diff < 86400 Then
-                                        thisItem1 = New Item
                                         If j Mod 2 = 0 Then
                                             thisItem1 = Data(Diff * 2)
                                         ElseIf j Mod 2 = 1 Then
@@ -924,7 +891,6 @@ Partial Public Class Decoder
                                         ' so Total_Mileage can have fewer entries than Speed, and
                                         ' its positions need not match Speed's.
                                         SpeedData.Total_Mileage.Add(CInt(thisItem1.Total_Sum_Speed))
-                                        thisItem1 = New Item
                                     End If
                                 Catch ex As Exception
                                     LogInfo.Add_Log_Decode("_208_Decode()每秒總里程資料放入車速資料區塊時發生異常：" + ex.Message + "(" + ex.ToString() + ")")
