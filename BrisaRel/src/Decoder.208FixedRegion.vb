@@ -17,32 +17,10 @@ Partial Public Class Decoder
         Dim byteSource() As Byte 'Item陣列來源
         byteSource = My.Computer.FileSystem.ReadAllBytes(filename)
         Dim _pos As Int64 = 0
-        Dim Last_Kilometer_Index As Int64 = 0
-        Dim Now_Kilometer_Index As Int64 = 0
-        Dim _CData As Item = CType(Nothing, Item)
-        Dim _temp As String = ""
-        Dim Time_Start As Date = CDate("1980-09-19")
-        Dim Last_Index As Char = "A"c
-        Dim Last_Change_Time_Interval As Int64 = 0
-        Dim Now_Time_Adjust_Index As Int64 = 0
-        Dim Last_Activity_Type_Change_Index As Int32 = 0
-        Dim Last_IO As Int16 = 0
-        Dim Date_Time_Length As Int32 = 6
-        Dim Is_Data_Found As Boolean = False
-        Dim Last_Code As Int32 = 0
-        Dim Last_Event_Code As Int32 = 0
-        Dim Last_Fault_Code As Int32 = 0
-        Dim Time_Adjust_Gap_Time As Int64 = 0
-        Dim Fault_Gap_Time As Int32 = 0
-        Dim Activity_Type_Change_Gap_Time As Int32 = 0
-        Dim Last_Time_temp As Date = CDate("1970-01-01 08:00:00")
-        Dim Data_Table_Filling_Flag As Int32 = 0
-        Dim Last_Kilometer As Int64 = 0
-        Dim Data_Gap_IO As Int64
+        Dim Slot_Index As Int64
 
         Driver_Data = New DataTable
         Driver_Data.Columns.Add("Driver_ID")
-        Dim Now_Time As Date = Now
 
         ' Only the last path segment is used, cut at its first dot. A name with exactly three "_"
         ' parts, such as "a_b_C.bin", gives "C" for both Bus_ID and Car_Engine. Any other name
@@ -122,7 +100,7 @@ Partial Public Class Decoder
                 ' Block code 2 is decoded with 125 as the size argument, and every other code with
                 ' 2.
                 If Block_Code = "2" Then
-                    If Not _208_Fixed_Region_Decode(byteSource, _pos, Block_Code, Block_Name, Block_Length, 125, ErrorMsg) Then
+                    If Not _208_Fixed_Region_Decode(byteSource, _pos, Block_Code, Block_Name, Block_Length, Block_Size_3, ErrorMsg) Then
                         Return "208"
                     End If
                 Else
@@ -162,8 +140,8 @@ Partial Public Class Decoder
                 End If
             Next
 
-            Dim _Data2 As Item = Nothing
-            Dim I_activity As Int32 = 0
+            Dim Slot_Item As Item = Nothing
+            Dim Expansion_Index As Int32 = 0
             Dim index_current_Activity As Int32 = 0
             '以變更點作遍尋
             Dim Activity_Type_Change_Data_nonRevised As New List(Of Protocol208.Activity_Type_Change_Data)
@@ -173,16 +151,12 @@ Partial Public Class Decoder
             ' one, so repeated starts by the same driver become one change point.
             For _Ctmp As Int32 = 0 To Activity_Type_Change_Data_tmp.Count - 1
                 If String.IsNullOrEmpty(Last_name) = True Then
-                    Dim _data4 As New Protocol208.Activity_Type_Change_Data
-                    _data4 = Activity_Type_Change_Data_tmp(_Ctmp)
-                    Activity_Type_Change_Data_nonRevised.Add(_data4)
+                    Activity_Type_Change_Data_nonRevised.Add(Activity_Type_Change_Data_tmp(_Ctmp))
                     Last_name = Activity_Type_Change_Data_tmp(_Ctmp).Driver_Name
                 End If
                 If Activity_Type_Change_Data_tmp(_Ctmp).After_Change_Activity_Type = "行駛中" OrElse Activity_Type_Change_Data_tmp(_Ctmp).After_Change_Activity_Type = "1" Then
                     If Last_name <> Activity_Type_Change_Data_tmp(_Ctmp).Driver_Name Then
-                        Dim _data3 As New Protocol208.Activity_Type_Change_Data
-                        _data3 = Activity_Type_Change_Data_tmp(_Ctmp)
-                        Activity_Type_Change_Data_nonRevised.Add(_data3)
+                        Activity_Type_Change_Data_nonRevised.Add(Activity_Type_Change_Data_tmp(_Ctmp))
                         Last_name = Activity_Type_Change_Data_tmp(_Ctmp).Driver_Name
                     End If
                 End If
@@ -195,44 +169,44 @@ Partial Public Class Decoder
             ' 172800 slots of 500 ms cover one day from midnight, 86400 seconds times 2. Slot 2*s
             ' is second s and slot 2*s+1 is half a second later.
             For ct As Int32 = 0 To 172799
-                _Data2 = New Item
-                _Data2.Date_Time = Format(_start.AddMilliseconds(ct * 500), "yyyy/MM/dd HH:mm:ss.fff")
+                Slot_Item = New Item
+                Slot_Item.Date_Time = Format(_start.AddMilliseconds(ct * 500), "yyyy/MM/dd HH:mm:ss.fff")
 
                 If Protocol208.listOther_Expansion_Data.Count > 0 Then
                     ' The Date is turned into a string and parsed back, which drops the
                     ' milliseconds, so both half-second slots of one second are compared against
                     ' that whole second.
-                    Dim ascii_Old_Item As Date = Date.Parse(_start.AddMilliseconds(ct * 500))
-                    ' I_activity only moves forward and is never reset between slots, so
+                    Dim Slot_Time As Date = Date.Parse(_start.AddMilliseconds(ct * 500))
+                    ' Expansion_Index only moves forward and is never reset between slots, so
                     ' Other_Expansion records must be in ascending StartDateTime order. Before the
                     ' first record the first record's mileage is shown, and after the last one the
                     ' last record's mileage.
                     Do
-                        If I_activity <= Protocol208.listOther_Expansion_Data.Count - 1 Then
-                            tmp_lastitem = Date.Parse(Protocol208.listOther_Expansion_Data(I_activity).StartDateTime)
+                        If Expansion_Index <= Protocol208.listOther_Expansion_Data.Count - 1 Then
+                            tmp_lastitem = Date.Parse(Protocol208.listOther_Expansion_Data(Expansion_Index).StartDateTime)
                         End If
                         '   等候SSTC變更
-                        If I_activity + 1 <= Protocol208.listOther_Expansion_Data.Count - 1 Then
-                            tmp_nextitem = Date.Parse(Protocol208.listOther_Expansion_Data(I_activity + 1).StartDateTime)
+                        If Expansion_Index + 1 <= Protocol208.listOther_Expansion_Data.Count - 1 Then
+                            tmp_nextitem = Date.Parse(Protocol208.listOther_Expansion_Data(Expansion_Index + 1).StartDateTime)
                         End If
-                        Dim diff3 As TimeSpan = ascii_Old_Item.Subtract(tmp_lastitem)
+                        Dim diff3 As TimeSpan = Slot_Time.Subtract(tmp_lastitem)
                         Dim diff3_MS As Int64 = (diff3.TotalMilliseconds)
-                        Dim diff4 As TimeSpan = ascii_Old_Item.Subtract(tmp_nextitem)
+                        Dim diff4 As TimeSpan = Slot_Time.Subtract(tmp_nextitem)
                         Dim diff4_MS As Int64 = (diff4.TotalMilliseconds)
 
                         '   改顯示該點最後一次記錄到之總里程，而非未來值
                         If diff3_MS < 0 Then
-                            _Data2.Total_Sum_Speed = Protocol208.listOther_Expansion_Data(I_activity).Total_Mileage
+                            Slot_Item.Total_Sum_Speed = Protocol208.listOther_Expansion_Data(Expansion_Index).Total_Mileage
                             Exit Do
                         ElseIf diff3_MS >= 0 And diff4_MS < 0 Then
-                            _Data2.Total_Sum_Speed = Protocol208.listOther_Expansion_Data(I_activity).Total_Mileage
+                            Slot_Item.Total_Sum_Speed = Protocol208.listOther_Expansion_Data(Expansion_Index).Total_Mileage
                             Exit Do
                         Else
                             If diff4_MS >= 0 Then
-                                If I_activity < Protocol208.listOther_Expansion_Data.Count - 1 Then
-                                    I_activity += 1
+                                If Expansion_Index < Protocol208.listOther_Expansion_Data.Count - 1 Then
+                                    Expansion_Index += 1
                                 Else
-                                    _Data2.Total_Sum_Speed = Protocol208.listOther_Expansion_Data(I_activity).Total_Mileage
+                                    Slot_Item.Total_Sum_Speed = Protocol208.listOther_Expansion_Data(Expansion_Index).Total_Mileage
                                     Exit Do
                                 End If
                             End If
@@ -242,7 +216,7 @@ Partial Public Class Decoder
                 '------------------------------------
                 ' 活動狀態 SSTC記錄
                 If Activity_Type_Change_Data_nonRevised.Count > 0 Then
-                    Dim ascii_Old_Item As Date = Date.Parse(_start.AddMilliseconds(ct * 500))
+                    Dim Slot_Time As Date = Date.Parse(_start.AddMilliseconds(ct * 500))
                     ' index_current_Activity only moves forward across slots, so the kept change
                     ' points must be in time order. Slots before the first change point show
                     ' "尚未打卡", and after the last one its driver stays on.
@@ -259,37 +233,37 @@ Partial Public Class Decoder
                             tmp_activity_nextitem = tmp_activity_item
                         End If
 
-                        Dim diff3 As TimeSpan = ascii_Old_Item.Subtract(tmp_activity_item)
+                        Dim diff3 As TimeSpan = Slot_Time.Subtract(tmp_activity_item)
                         ' Int32 is wide enough here because change points were kept only inside
                         ' the day, so the difference stays within ±86,400,000 ms. The mileage loop
                         ' uses Int64 because its records are not limited to the day.
                         Dim diff3_MS As Int32 = (diff3.TotalMilliseconds)
-                        Dim diff4 As TimeSpan = ascii_Old_Item.Subtract(tmp_activity_nextitem)
+                        Dim diff4 As TimeSpan = Slot_Time.Subtract(tmp_activity_nextitem)
                         Dim diff4_MS As Int32 = (diff4.TotalMilliseconds)
 
                         '   判斷顯示
                         If diff3_MS < 0 Then
                             ' 與改日期 第一筆變更點時間尚未到達
-                            _Data2.Driver_Num = "尚未打卡"
+                            Slot_Item.Driver_Num = "尚未打卡"
                             Exit Do
                         ElseIf diff3_MS >= 0 And diff4_MS < 0 Then
-                            _Data2.Driver_Num = Activity_Type_Change_Data_nonRevised(index_current_Activity).Driver_Name
+                            Slot_Item.Driver_Num = Activity_Type_Change_Data_nonRevised(index_current_Activity).Driver_Name
                             Exit Do
                         Else
                             If diff4_MS >= 0 Then
                                 If index_current_Activity < Activity_Type_Change_Data_nonRevised.Count - 1 Then
                                     index_current_Activity += 1
                                 Else
-                                    _Data2.Driver_Num = Activity_Type_Change_Data_nonRevised(index_current_Activity).Driver_Name
+                                    Slot_Item.Driver_Num = Activity_Type_Change_Data_nonRevised(index_current_Activity).Driver_Name
                                     Exit Do
                                 End If
                             End If
                         End If
                     Loop
                 Else
-                    _Data2.Driver_Num = "尚未打卡"
+                    Slot_Item.Driver_Num = "尚未打卡"
                 End If
-                Data.Add(_Data2)
+                Data.Add(Slot_Item)
             Next
 
             If Protocol208.listSpeed_Data.Count > 0 Then
@@ -305,18 +279,16 @@ Partial Public Class Decoder
                                     ' slot. For a start of 08:00:00 and A = 5, that is 28802
                                     ' seconds after midnight and slot 57605.
                                     Dim _tmpDate As Date = _start2.AddSeconds(A \ 2)
-                                    Data_Gap_IO = DateDiff(DateInterval.Second, _start, _tmpDate)
-                                    Data_Gap_IO = Data_Gap_IO * 2
+                                    Slot_Index = DateDiff(DateInterval.Second, _start, _tmpDate)
+                                    Slot_Index = Slot_Index * 2
                                     ' Samples before midnight or past the end of the day are
                                     ' skipped. A StartDateTime that fails to parse stays at
                                     ' Date.MinValue and lands far below zero. A later record
                                     ' overwrites the speed of an earlier one in the same slot.
-                                    If Data_Gap_IO > -1 AndAlso Data_Gap_IO < 172800 Then
-                                        _Data2 = New Item
-                                        _Data2 = CType(Data(Data_Gap_IO), Item)
-                                        _Data2.Speed = Protocol208.listSpeed_Data(data_index).Speed(A)
-                                        Data(Data_Gap_IO) = _Data2
-                                        _Data2 = New Item
+                                    If Slot_Index > -1 AndAlso Slot_Index < 172800 Then
+                                        Slot_Item = Data(Slot_Index)
+                                        Slot_Item.Speed = Protocol208.listSpeed_Data(data_index).Speed(A)
+                                        Data(Slot_Index) = Slot_Item
                                     End If
                                 Catch ex As Exception
                                     LogInfo.Add_Log_Decode("_208_Decode()每秒時速資料放入Data陣列時發生異常：" & ex.Message & "(" & ex.ToString & ")")
@@ -326,14 +298,12 @@ Partial Public Class Decoder
                             ElseIf A Mod 2 = 1 Then '(Mod = 餘數)
                                 Try
                                     Dim _tmpDate As Date = _start2.AddSeconds(A \ 2)
-                                    Data_Gap_IO = DateDiff(DateInterval.Second, _start, _tmpDate)
-                                    Data_Gap_IO = Data_Gap_IO * 2 + 1
-                                    If Data_Gap_IO > -1 AndAlso Data_Gap_IO < 172800 Then
-                                        _Data2 = New Item
-                                        _Data2 = CType(Data(Data_Gap_IO), Item)
-                                        _Data2.Speed = Protocol208.listSpeed_Data(data_index).Speed(A)
-                                        Data(Data_Gap_IO) = _Data2
-                                        _Data2 = New Item
+                                    Slot_Index = DateDiff(DateInterval.Second, _start, _tmpDate)
+                                    Slot_Index = Slot_Index * 2 + 1
+                                    If Slot_Index > -1 AndAlso Slot_Index < 172800 Then
+                                        Slot_Item = Data(Slot_Index)
+                                        Slot_Item.Speed = Protocol208.listSpeed_Data(data_index).Speed(A)
+                                        Data(Slot_Index) = Slot_Item
                                     End If
                                 Catch ex As Exception
                                     LogInfo.Add_Log_Decode("_208_Decode()每秒時速資料放入Data陣列時發生異常：" & ex.Message & "(" & ex.ToString & ")")
@@ -361,16 +331,14 @@ Partial Public Class Decoder
                                 Dim diff_Time As TimeSpan = _tmpDate.Subtract(_start4)
                                 Dim Data_Gap_Second As Int64 = (diff_Time.TotalSeconds)
                                 If Data_Gap_Second > -1 AndAlso Data_Gap_Second < 86400 Then
-                                    _Data2 = New Item
                                     If A Mod 2 = 0 Then '(Mod = 餘數)
-                                        _Data2 = CType(Data(Data_Gap_Second * 2), Item)
+                                        Slot_Item = Data(Data_Gap_Second * 2)
                                     ElseIf A Mod 2 = 1 Then
-                                        _Data2 = CType(Data(Data_Gap_Second * 2 + 1), Item)
+                                        Slot_Item = Data(Data_Gap_Second * 2 + 1)
                                     End If
                                     ' Only samples inside the day get an entry here, so
                                     ' Total_Mileage can end up shorter than Speed.
-                                    Protocol208.listSpeed_Data(data_index).Total_Mileage.Add(_Data2.Total_Sum_Speed)
-                                    _Data2 = New Item
+                                    Protocol208.listSpeed_Data(data_index).Total_Mileage.Add(Slot_Item.Total_Sum_Speed)
                                 End If
                             Catch ex As Exception
                                 LogInfo.Add_Log_Decode("_208_Decode()每秒總里程資料放入車速資料區塊時發生異常：" & ex.Message & "(" & ex.ToString & ")")
