@@ -6,59 +6,16 @@ Partial Public Class Decoder
         ' Slot n of the day is read below as Data.Item(n), so Data must start empty before the
         ' 172800 slots are appended.
         Data.Clear()  '清空Data(解析後的資料存放於此處) 
-        Dim fileByte() As Byte, mDate As DateTime
+        Dim fileByte() As Byte
         ' The read and the file-name parsing sit outside the Try, so a missing or unreadable file
         ' throws to the caller instead of returning "208".
         fileByte = My.Computer.FileSystem.ReadAllBytes(filename)
 
-        Dim mTime As DateTime = "1980-09-19"
-        Dim item As New Decoder.Item
-        Dim start_time As DateTime, end_time As DateTime
         Dim Last_ReadIndx As Int64
-
-        Dim Next_ReadIndx As Int64
-        Dim Last_Total_Mileage As Long = 0, Total_Mileage As Long = 0
-        Dim tmpFilename As String = ""
-        Dim tmpChar As Char = "A"c
-        Dim mDateTime As DateTime
-        Dim tmpMileage As Double
-        Dim ErrorIndex As Int32
-        Dim Code As Int16 = 0
-
-        Dim P1_in, P2_in, P3_in, P4_in, P0_in As Int32
-
-        '初始化各個指針(位置索引值)
-
-        Dim mileage_Index As Int16
-        Dim SEGMENT_SMALL_LENGTH As Int16
-        Dim SEGMENT_BIG_LENGTH As Int16
-
-        Dim p As Boolean = False
-        Dim Fault_Index As Int32
-
-        Dim Event_Index As Int32
-
-        Dim Wi_Return_Event_Index As Int32
-
-        Dim Position_Index As Int32
-
-        Dim Touch_Index As Int32
-        Dim Correction_Index As Int32
-
-        Dim Event_Data_Record_DateTime As DateTime = "1970-01-01 08:00:00"
-        Dim SaveInt As Int32
-        Dim Time_Continue_Index As Int64
-
-        Dim RPM_Last_Tmp_Index As Int64
-
-        SaveInt = 0
-        Time_Continue_Index = 0
 
         '初始化DataTable並建立Columns後再存入資料,最後再存入DB改以DataTable方式存入
         Driver_Data = New DataTable
         Driver_Data.Columns.Add("Driver_ID")
-
-        Dim mNow As DateTime = Now
 
         ' Bus_ID and Car_Engine come from the part of the file name before its first dot, split on
         ' "_". Only exactly three parts are used, and the third is taken. Example: "x_y_z.bin"
@@ -74,12 +31,6 @@ Partial Public Class Decoder
             Car_Engine = "------"
         End If
 
-        Dim P0_Length_Max As Int16 = 2
-
-        Dim P1_length_max As Int16 = 2
-        Dim P2_length_max As Int16 = 2
-        Dim P3_length_max As Int16 = 2
-        Dim P4_length_max As Int16 = 2
         Try '開始Decode
             '清空 [故障資料]、[事件資料]、[速度資料]、[修正資料]、[時間調整資料]、[疲勞駕駛基準值]、[睡眠時間基準值]、[駕駛狀態變更資料]、[定位資料]共用清單List
 
@@ -116,7 +67,7 @@ Partial Public Class Decoder
             Last_ReadIndx += 2
             Dim item_Code_Value As String = String.Empty
             Dim item_Name As String = String.Empty
-            Dim item_value As Int32 = 0, item_Offset As Int32 = 0
+            Dim item_Length As Int32 = 0, item_Offset As Int32 = 0
             LogInfo.Add_Log_Decode("檔案(" & filename & ")解析開始--------------------")
             ' Each block starts with a 23-byte header: a 1-byte code, an 18-byte Big5 name and a
             ' 4-byte length. The loop stops one byte short of the end, which leaves a single
@@ -127,26 +78,26 @@ Partial Public Class Decoder
                 Last_ReadIndx += 1
                 item_Name = mShare.ByteToBig5(fileByte, Last_ReadIndx, 18)
                 Last_ReadIndx += 18
-                item_value = mShare.ByteToInt32(fileByte, Last_ReadIndx, 4, False)
+                item_Length = mShare.ByteToInt32(fileByte, Last_ReadIndx, 4, False)
                 Last_ReadIndx += 4
                 Dim item_Code_Msg As String = "【代碼：" & item_Code_Value & "】"
                 Dim item_Name_Msg As String = "【名稱：" & item_Name & "】"
                 Dim item_Offset_Msg As String = "【代碼所在Byte索引值：" & item_Offset & "】"
                 ' A declared length larger than the whole file stops parsing with ErrorMsg set.
-                If item_value > fileByte.Length Then
-                    ErrorMsg = "【檔案解析NG】：資料區塊" & item_Code_Msg & item_Offset_Msg & item_Name_Msg & "資料長度(" & item_value & ")超出檔案長度(" & fileByte.Length & ")!"
+                If item_Length > fileByte.Length Then
+                    ErrorMsg = "【檔案解析NG】：資料區塊" & item_Code_Msg & item_Offset_Msg & item_Name_Msg & "資料長度(" & item_Length & ")超出檔案長度(" & fileByte.Length & ")!"
                     LogInfo.Add_Log_Decode(ErrorMsg)
                     Return "208"
                 Else
-                    If My.Settings.DebugMode = True Then LogInfo.Add_Log_Decode("[檔案解析OK]：資料區塊" & item_Code_Msg & item_Offset_Msg & item_Name_Msg & "資料長度(" & item_value & ") ≦ 檔案長度(" & fileByte.Length & ")!")
+                    If My.Settings.DebugMode = True Then LogInfo.Add_Log_Decode("[檔案解析OK]：資料區塊" & item_Code_Msg & item_Offset_Msg & item_Name_Msg & "資料長度(" & item_Length & ") ≦ 檔案長度(" & fileByte.Length & ")!")
                 End If
                 ' Code 3 blocks pass 125 as the sixth argument, and every other code passes 2.
                 If item_Code_Value = "3" Then
-                    If _208_Dynamic_Region_DeCode(fileByte, Last_ReadIndx, item_Code_Value, item_Name, item_value, 125, ErrorMsg) = False Then
+                    If _208_Dynamic_Region_DeCode(fileByte, Last_ReadIndx, item_Code_Value, item_Name, item_Length, 125, ErrorMsg) = False Then
                         Return "208"
                     End If
                 Else
-                    If _208_Dynamic_Region_DeCode(fileByte, Last_ReadIndx, item_Code_Value, item_Name, item_value, 2, ErrorMsg) = False Then
+                    If _208_Dynamic_Region_DeCode(fileByte, Last_ReadIndx, item_Code_Value, item_Name, item_Length, 2, ErrorMsg) = False Then
                         Return "208"
                     End If
                 End If
@@ -189,7 +140,7 @@ Partial Public Class Decoder
                 End If
             Next
 
-            Dim item_Activity_Data As New Decoder.Item()
+            Dim Slot_Item As New Decoder.Item()
             Dim z_Other_Expansion_Index As Int32 = 0
             Dim z_ActivityChange_Index As Int32 = 0
             '行車日期開始抓取資料
@@ -218,15 +169,15 @@ Partial Public Class Decoder
             ' 172800 slots are 86400 seconds times 2, and slot timei sits timei * 500 ms after
             ' midnight of Data_Date. Example: timei 7201 is 01:00:00.500.
             For timei As Int32 = 0 To 172799
-                item_Activity_Data = New Decoder.Item()
+                Slot_Item = New Decoder.Item()
                 '日期
-                item_Activity_Data.Date_Time = Format(z_Data_Date.AddMilliseconds(timei * 500), "yyyy/MM/dd HH:mm:ss.fff")
+                Slot_Item.Date_Time = Format(z_Data_Date.AddMilliseconds(timei * 500), "yyyy/MM/dd HH:mm:ss.fff")
                 ' With no expansion records, Total_Sum_Speed keeps the Item default in every slot.
                 If listOther_Expansion_Data.Count > 0 Then
                     ' The DateTime passes through a string before DateTime.Parse, and that text
                     ' has no milliseconds. Both half-second slots of one second therefore compare
                     ' as the same whole second.
-                    Dim start_date_time3 As DateTime = DateTime.Parse(z_Data_Date.AddMilliseconds(timei * 500)),
+                    Dim Slot_Time As DateTime = DateTime.Parse(z_Data_Date.AddMilliseconds(timei * 500)),
                         start_date_time1 As DateTime, start_date_time2 As DateTime
                     ' Forward-only walk through listOther_Expansion_Data that never steps back, so
                     ' the list must be in ascending StartDateTime order. A slot before the first
@@ -239,23 +190,23 @@ Partial Public Class Decoder
                         If z_Other_Expansion_Index + 1 <= listOther_Expansion_Data.Count - 1 Then
                             start_date_time2 = DateTime.Parse(listOther_Expansion_Data(z_Other_Expansion_Index + 1).StartDateTime)
                         End If
-                        Dim ts3 As TimeSpan = start_date_time3.Subtract(start_date_time1)
+                        Dim ts3 As TimeSpan = Slot_Time.Subtract(start_date_time1)
                         Dim afterMs3 As Int64 = ts3.TotalMilliseconds
-                        Dim ts2 As TimeSpan = start_date_time3.Subtract(start_date_time2)
+                        Dim ts2 As TimeSpan = Slot_Time.Subtract(start_date_time2)
                         Dim afterMs2 As Int64 = ts2.TotalMilliseconds
 
                         If afterMs3 < 0 Then
-                            item_Activity_Data.Total_Sum_Speed = listOther_Expansion_Data(z_Other_Expansion_Index).Total_Mileage
+                            Slot_Item.Total_Sum_Speed = listOther_Expansion_Data(z_Other_Expansion_Index).Total_Mileage
                             Exit While
                         ElseIf afterMs3 >= 0 And afterMs2 < 0 Then
-                            item_Activity_Data.Total_Sum_Speed = listOther_Expansion_Data(z_Other_Expansion_Index).Total_Mileage
+                            Slot_Item.Total_Sum_Speed = listOther_Expansion_Data(z_Other_Expansion_Index).Total_Mileage
                             Exit While
                         Else
                             If afterMs2 >= 0 Then
                                 If z_Other_Expansion_Index < listOther_Expansion_Data.Count - 1 Then
                                     z_Other_Expansion_Index += 1
                                 Else
-                                    item_Activity_Data.Total_Sum_Speed = listOther_Expansion_Data(z_Other_Expansion_Index).Total_Mileage
+                                    Slot_Item.Total_Sum_Speed = listOther_Expansion_Data(z_Other_Expansion_Index).Total_Mileage
                                     Exit While
 
                                 End If
@@ -266,7 +217,7 @@ Partial Public Class Decoder
                 '駕駛人
 
                 If tmp_z_Tacho_Data.Count > 0 Then
-                    Dim start_date_time3 As DateTime = DateTime.Parse(z_Data_Date.AddMilliseconds(timei * 500)), start_date_time1 As DateTime, start_date_time2 As DateTime
+                    Dim Slot_Time As DateTime = DateTime.Parse(z_Data_Date.AddMilliseconds(timei * 500)), start_date_time1 As DateTime, start_date_time2 As DateTime
                     ' Same forward-only walk, so tmp_z_Tacho_Data must be ascending by
                     ' Activity_Type_Change_DateTime. Slots before the first entry get "尚未打卡".
                     While True
@@ -281,34 +232,34 @@ Partial Public Class Decoder
                             start_date_time2 = start_date_time1
                         End If
 
-                        Dim ts3 As TimeSpan = start_date_time3.Subtract(start_date_time1)
+                        Dim ts3 As TimeSpan = Slot_Time.Subtract(start_date_time1)
                         ' Int32 holds about 24.8 days of milliseconds. The entries were filtered
                         ' to this day, so the differences stay inside that range.
                         Dim afterMs3 As Int32 = ts3.TotalMilliseconds
-                        Dim ts2 As TimeSpan = start_date_time3.Subtract(start_date_time2)
+                        Dim ts2 As TimeSpan = Slot_Time.Subtract(start_date_time2)
                         Dim afterMs2 As Int32 = ts2.TotalMilliseconds
                         If afterMs3 < 0 Then
-                            item_Activity_Data.Driver_Num = "尚未打卡"
+                            Slot_Item.Driver_Num = "尚未打卡"
                             Exit While
                         ElseIf afterMs3 >= 0 And afterMs2 < 0 Then
-                            item_Activity_Data.Driver_Num = tmp_z_Tacho_Data(z_ActivityChange_Index).Driver_Name
+                            Slot_Item.Driver_Num = tmp_z_Tacho_Data(z_ActivityChange_Index).Driver_Name
                             Exit While
                         Else
                             If afterMs2 >= 0 Then
                                 If z_ActivityChange_Index < tmp_z_Tacho_Data.Count - 1 Then
                                     z_ActivityChange_Index += 1
                                 Else
-                                    item_Activity_Data.Driver_Num = tmp_z_Tacho_Data(z_ActivityChange_Index).Driver_Name
+                                    Slot_Item.Driver_Num = tmp_z_Tacho_Data(z_ActivityChange_Index).Driver_Name
                                     Exit While
                                 End If
                             End If
                         End If
                     End While
                 Else
-                    item_Activity_Data.Driver_Num = "尚未打卡"
+                    Slot_Item.Driver_Num = "尚未打卡"
                 End If
 
-                Data.Add(item_Activity_Data)  '將秒資料加入Data
+                Data.Add(Slot_Item)  '將秒資料加入Data
             Next
             '將時速資料塞入Data
             If listSpeed_Data.Count > 0 Then
@@ -330,11 +281,9 @@ Partial Public Class Decoder
                                     SecondIndex = DateDiff(DateInterval.Second, z_Data_Date, tmpDate)
                                     SecondIndex = SecondIndex * 2
                                     If SecondIndex > -1 AndAlso SecondIndex < 172800 Then
-                                        item_Activity_Data = New Decoder.Item()
-                                        item_Activity_Data = Data.Item(SecondIndex)
-                                        item_Activity_Data.Speed = listSpeed_Data(cnt_Speed_1).Speed(cnt_Speed_2)
-                                        Data.Item(SecondIndex) = item_Activity_Data
-                                        item_Activity_Data = New Decoder.Item()
+                                        Slot_Item = Data.Item(SecondIndex)
+                                        Slot_Item.Speed = listSpeed_Data(cnt_Speed_1).Speed(cnt_Speed_2)
+                                        Data.Item(SecondIndex) = Slot_Item
                                     End If
                                 Catch ex As Exception
                                     LogInfo.Add_Log_Decode("_208_Decode()每秒時速資料放入Data陣列時發生異常：" & ex.Message & "(" & ex.ToString & ")")
@@ -349,11 +298,9 @@ Partial Public Class Decoder
                                     SecondIndex = DateDiff(DateInterval.Second, z_Data_Date, tmpDate)
                                     SecondIndex = SecondIndex * 2 + 1
                                     If SecondIndex > -1 AndAlso SecondIndex < 172800 Then
-                                        item_Activity_Data = New Decoder.Item()
-                                        item_Activity_Data = Data.Item(SecondIndex)
-                                        item_Activity_Data.Speed = listSpeed_Data(cnt_Speed_1).Speed(cnt_Speed_2)
-                                        Data.Item(SecondIndex) = item_Activity_Data
-                                        item_Activity_Data = New Decoder.Item()
+                                        Slot_Item = Data.Item(SecondIndex)
+                                        Slot_Item.Speed = listSpeed_Data(cnt_Speed_1).Speed(cnt_Speed_2)
+                                        Data.Item(SecondIndex) = Slot_Item
                                     End If
                                 Catch ex As Exception
                                     LogInfo.Add_Log_Decode("_208_Decode()每秒時速資料放入Data陣列時發生異常：" & ex.Message & "(" & ex.ToString & ")")
@@ -388,14 +335,12 @@ Partial Public Class Decoder
                                 SecondIndex2 = mDiff.TotalSeconds
                                 ' 86400 seconds here is the same bound as 172800 slots.
                                 If SecondIndex2 > -1 AndAlso SecondIndex2 < 86400 Then
-                                    item_Activity_Data = New Decoder.Item()
                                     If cnt_Speed_2 Mod 2 = 0 Then
-                                        item_Activity_Data = Data.Item(SecondIndex2 * 2)
+                                        Slot_Item = Data.Item(SecondIndex2 * 2)
                                     ElseIf cnt_Speed_2 Mod 2 = 1 Then
-                                        item_Activity_Data = Data.Item(SecondIndex2 * 2 + 1)
+                                        Slot_Item = Data.Item(SecondIndex2 * 2 + 1)
                                     End If
-                                    listSpeed_Data(cnt_Speed_1).Total_Mileage.Add(item_Activity_Data.Total_Sum_Speed)
-                                    item_Activity_Data = New Decoder.Item()
+                                    listSpeed_Data(cnt_Speed_1).Total_Mileage.Add(Slot_Item.Total_Sum_Speed)
                                 End If
                             Catch ex As Exception
                                 LogInfo.Add_Log_Decode("_208_Decode()每秒總里程資料放入車速資料區塊時發生異常：" & ex.Message & "(" & ex.ToString & ")")
@@ -409,7 +354,6 @@ Partial Public Class Decoder
 
             '將轉速資料塞入Data
             '資料先同步好後再抓
-            Dim tmpTime As DateTime
             Dim rpmSpeedIndex As Int32 = 0
             If listRPM_Data.Count > 0 Then
                 ' Each RPM record fills both slots of its second: the even slot here and the odd
@@ -423,23 +367,21 @@ Partial Public Class Decoder
                         SecondIndex = DateDiff(DateInterval.Second, z_Data_Date, tmpDateRpm)
                         SecondIndex = SecondIndex * 2 '可從3 更改為2
                         If SecondIndex > -1 AndAlso SecondIndex < 172800 Then  '可從 86400 更改為172800
-                            item_Activity_Data = New Decoder.Item()
-                            item_Activity_Data = Data.Item(SecondIndex)
-                            item_Activity_Data.RPM = listRPM_Data(rpmIndex).RPM
-                            item_Activity_Data.GPS_Speed = listRPM_Data(rpmIndex).GPS_Speed
+                            Slot_Item = Data.Item(SecondIndex)
+                            Slot_Item.RPM = listRPM_Data(rpmIndex).RPM
+                            Slot_Item.GPS_Speed = listRPM_Data(rpmIndex).GPS_Speed
                             ' The digital inputs map in reverse, with D0 taking IO_8 through D7
                             ' taking IO_1.
-                            item_Activity_Data.D0 = listRPM_Data(rpmIndex).IO_8
-                            item_Activity_Data.D1 = listRPM_Data(rpmIndex).IO_7
-                            item_Activity_Data.D2 = listRPM_Data(rpmIndex).IO_6
-                            item_Activity_Data.D3 = listRPM_Data(rpmIndex).IO_5
-                            item_Activity_Data.D4 = listRPM_Data(rpmIndex).IO_4
-                            item_Activity_Data.D5 = listRPM_Data(rpmIndex).IO_3
-                            item_Activity_Data.D6 = listRPM_Data(rpmIndex).IO_2
-                            item_Activity_Data.D7 = listRPM_Data(rpmIndex).IO_1
+                            Slot_Item.D0 = listRPM_Data(rpmIndex).IO_8
+                            Slot_Item.D1 = listRPM_Data(rpmIndex).IO_7
+                            Slot_Item.D2 = listRPM_Data(rpmIndex).IO_6
+                            Slot_Item.D3 = listRPM_Data(rpmIndex).IO_5
+                            Slot_Item.D4 = listRPM_Data(rpmIndex).IO_4
+                            Slot_Item.D5 = listRPM_Data(rpmIndex).IO_3
+                            Slot_Item.D6 = listRPM_Data(rpmIndex).IO_2
+                            Slot_Item.D7 = listRPM_Data(rpmIndex).IO_1
 
-                            Data.Item(SecondIndex) = item_Activity_Data
-                            item_Activity_Data = New Decoder.Item()
+                            Data.Item(SecondIndex) = Slot_Item
 
                             ' rpmSpeedIndex is the even slot of the last in-day record, or 0
                             ' before any. Consecutive seconds differ by 2 and need no fill, and an
@@ -454,24 +396,22 @@ Partial Public Class Decoder
                                     If My.Settings.DebugMode = True Then LogInfo.Add_Log_Decode("[RPM時間：" & listRPM_Data(rpmIndex - 1).DateTime & "]&[RPM時間：" & listRPM_Data(rpmIndex).DateTime & "]之間差異為(" & tmp_Offset / 2 & "秒)需要補資料")
                                 End If
                                 For y = 1 To tmp_Offset - 1
-                                    item_Activity_Data = New Decoder.Item()
-                                    item_Activity_Data = Data.Item(rpmSpeedIndex + y)
+                                    Slot_Item = Data.Item(rpmSpeedIndex + y)
                                     ' The first record has no previous one, so the gap slots from
                                     ' slot 1 onward are left as they are.
                                     If rpmIndex = 0 Then
                                     Else
-                                        item_Activity_Data.D0 = listRPM_Data(rpmIndex - 1).IO_8
-                                        item_Activity_Data.D1 = listRPM_Data(rpmIndex - 1).IO_7
-                                        item_Activity_Data.D2 = listRPM_Data(rpmIndex - 1).IO_6
-                                        item_Activity_Data.D3 = listRPM_Data(rpmIndex - 1).IO_5
-                                        item_Activity_Data.D4 = listRPM_Data(rpmIndex - 1).IO_4
-                                        item_Activity_Data.D5 = listRPM_Data(rpmIndex - 1).IO_3
-                                        item_Activity_Data.D6 = listRPM_Data(rpmIndex - 1).IO_2
-                                        item_Activity_Data.D7 = listRPM_Data(rpmIndex - 1).IO_1
-                                        If My.Settings.DebugMode = True Then LogInfo.Add_Log_Decode("[時間：" & item_Activity_Data.Date_Time & "]的資料用[RPM時間：" & listRPM_Data(rpmIndex - 1).DateTime & "]來補資料")
+                                        Slot_Item.D0 = listRPM_Data(rpmIndex - 1).IO_8
+                                        Slot_Item.D1 = listRPM_Data(rpmIndex - 1).IO_7
+                                        Slot_Item.D2 = listRPM_Data(rpmIndex - 1).IO_6
+                                        Slot_Item.D3 = listRPM_Data(rpmIndex - 1).IO_5
+                                        Slot_Item.D4 = listRPM_Data(rpmIndex - 1).IO_4
+                                        Slot_Item.D5 = listRPM_Data(rpmIndex - 1).IO_3
+                                        Slot_Item.D6 = listRPM_Data(rpmIndex - 1).IO_2
+                                        Slot_Item.D7 = listRPM_Data(rpmIndex - 1).IO_1
+                                        If My.Settings.DebugMode = True Then LogInfo.Add_Log_Decode("[時間：" & Slot_Item.Date_Time & "]的資料用[RPM時間：" & listRPM_Data(rpmIndex - 1).DateTime & "]來補資料")
                                     End If
-                                    Data.Item(rpmSpeedIndex + y) = item_Activity_Data
-                                    item_Activity_Data = New Decoder.Item()
+                                    Data.Item(rpmSpeedIndex + y) = Slot_Item
                                 Next
                             End If
                             ' This only moves for records inside the day, so a record outside the
@@ -484,20 +424,18 @@ Partial Public Class Decoder
                         ' -1. The last even slot 172798 pairs with 172799.
                         SecondIndex = SecondIndex + 1
                         If SecondIndex > -1 AndAlso SecondIndex < 172800 Then
-                            item_Activity_Data = New Decoder.Item()
-                            item_Activity_Data = Data.Item(SecondIndex)
-                            item_Activity_Data.RPM = listRPM_Data(rpmIndex).RPM
-                            item_Activity_Data.GPS_Speed = listRPM_Data(rpmIndex).GPS_Speed
-                            item_Activity_Data.D0 = listRPM_Data(rpmIndex).IO_8
-                            item_Activity_Data.D1 = listRPM_Data(rpmIndex).IO_7
-                            item_Activity_Data.D2 = listRPM_Data(rpmIndex).IO_6
-                            item_Activity_Data.D3 = listRPM_Data(rpmIndex).IO_5
-                            item_Activity_Data.D4 = listRPM_Data(rpmIndex).IO_4
-                            item_Activity_Data.D5 = listRPM_Data(rpmIndex).IO_3
-                            item_Activity_Data.D6 = listRPM_Data(rpmIndex).IO_2
-                            item_Activity_Data.D7 = listRPM_Data(rpmIndex).IO_1
-                            Data.Item(SecondIndex) = item_Activity_Data
-                            item_Activity_Data = New Decoder.Item()
+                            Slot_Item = Data.Item(SecondIndex)
+                            Slot_Item.RPM = listRPM_Data(rpmIndex).RPM
+                            Slot_Item.GPS_Speed = listRPM_Data(rpmIndex).GPS_Speed
+                            Slot_Item.D0 = listRPM_Data(rpmIndex).IO_8
+                            Slot_Item.D1 = listRPM_Data(rpmIndex).IO_7
+                            Slot_Item.D2 = listRPM_Data(rpmIndex).IO_6
+                            Slot_Item.D3 = listRPM_Data(rpmIndex).IO_5
+                            Slot_Item.D4 = listRPM_Data(rpmIndex).IO_4
+                            Slot_Item.D5 = listRPM_Data(rpmIndex).IO_3
+                            Slot_Item.D6 = listRPM_Data(rpmIndex).IO_2
+                            Slot_Item.D7 = listRPM_Data(rpmIndex).IO_1
+                            Data.Item(SecondIndex) = Slot_Item
                         Else
                             LogInfo.Add_Log_Decode("轉速時間：" & listRPM_Data(rpmIndex).DateTime & " 超出本日範圍.")
                         End If
