@@ -1,7 +1,7 @@
 Imports NPOI.SS.UserModel
 Imports NPOI.HSSF.UserModel
 Imports System.IO.File
-Imports ValvoNix.Share
+Imports ValvoNix.mShare
 
 Partial Public Class Decoder
 
