@@ -10,7 +10,7 @@ Partial Public Class Decoder
     ''' <summary>
     ''' 解碼208動態區塊 (Block)
     ''' </summary>
-    Private Function _208_Dynamic_Region_DeCode(ByRef bArray() As Byte, ByRef Idx As String, ByVal Code As String, ByVal Name As String, ByVal Data_Length As Integer, ByVal Min_Data_Length As Integer, ByRef ErrorMsg As String) As Boolean
+    Private Function _208_Dynamic_Region_DeCode(ByRef bArray() As Byte, ByRef Idx As Long, ByVal Code As String, ByVal Name As String, ByVal Data_Length As Integer, ByVal Min_Data_Length As Integer, ByRef ErrorMsg As String) As Boolean
         Try
 
             ' Each case reads its records from bArray at Idx and leaves Idx just past them, so the

@@ -21,7 +21,7 @@ Partial Public Class Decoder
     ''' <returns></returns>
     Private Function _208_Fixed_Region_Decode( _
         ByRef bArray() As Byte, _
-        ByRef Idx As String, _
+        ByRef Idx As Long, _
         ByVal Code As String, _
         ByVal Name As String, _
         ByVal Data_Length As Integer, _
