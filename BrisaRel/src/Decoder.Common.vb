@@ -73,13 +73,13 @@ Partial Public Class Decoder
             str_BitNo = Format(Val(Convert.ToString((Convert.ToInt32(Hex(IO_Status), 16)), 2)), "00000000")
             ' Character 6 of the padded string is bit 1 (value 2). In "00000110" it is "1", so ACC
             ' counts as on.
-            Dim IO_Caulation As String = str_BitNo.Substring(6, 1)
+            Dim ACC_Bit As String = str_BitNo.Substring(6, 1)
             ' In debug mode IO_DateTime is logged as given, already yyyy/MM/dd HH:mm:ss text.
             If My.Settings.DebugMode = True Then
-                LogInfo.Add_Log_Decode("[Table 10 其他擴充資料表]" & "[索引資訊：" & IndexInfo & "][時間：" & IO_DateTime & "][IO狀態：" & str_BitNo & "][ACC狀態：" & IO_Caulation & "]")
+                LogInfo.Add_Log_Decode("[Table 10 其他擴充資料表]" & "[索引資訊：" & IndexInfo & "][時間：" & IO_DateTime & "][IO狀態：" & str_BitNo & "][ACC狀態：" & ACC_Bit & "]")
             End If
 
-            If IO_Caulation = "0" Then
+            If ACC_Bit = "0" Then
                 Return False
             Else
                 Return True
@@ -131,7 +131,6 @@ Partial Public Class Decoder
         Dim CurrentData As New Decoder.Item()
         Dim Speed_1 As Double = 0.0
         Dim Speed_2 As Double = 0.0
-        Dim Speed_3 As Double = 0.0
         For i As Integer = 0 To 86400 - 1
             ' CType unboxes a copy of the Item, so changing its Speed does not touch Data. This is
             ' why the results are collected in TmpData and Data is replaced afterwards.
@@ -182,8 +181,6 @@ Partial Public Class Decoder
         ' TmpData.Clear.
         Data = TmpData.Clone
         TmpData.Clear()
-
-        CurrentData = Nothing
     End Sub
 #End Region
 #Region "共用函數：資料結構"
