@@ -13,12 +13,6 @@ Public Class frm208Report
     ''' system log tab stays blank.
     ''' </summary>
     Public LogFilePath As String = ""
-    Dim FormatType As String = ""
-    Dim Datas As ArrayList
-    ''' <summary>
-    ''' 欄位資料
-    ''' </summary>
-    Dim Data As ArrayList
     ''' <summary>
     ''' 車機檔名
     ''' </summary>
@@ -154,15 +148,15 @@ Public Class frm208Report
         Dim bl_Speed_Head_Data As New BindingList(Of Speed_Head_Data)
         If listSpeed_Data IsNot Nothing Then
             For i As Integer = 0 To listSpeed_Data.Count - 1
-                Dim temp_Haed As New Speed_Head_Data
+                Dim temp_Head As New Speed_Head_Data
                 ' The head rows are numbered from 1. The double-click handler subtracts 1 to get
                 ' back to the position in listSpeed_Data, so this numbering and that subtraction
                 ' must stay in step.
-                temp_Haed.Index = i + 1
+                temp_Head.Index = i + 1
 
                 Dim temp_Data = listSpeed_Data(i)
-                temp_Haed.StartDateTime = temp_Data.StartDateTime
-                bl_Speed_Head_Data.Add(temp_Haed)
+                temp_Head.StartDateTime = temp_Data.StartDateTime
+                bl_Speed_Head_Data.Add(temp_Head)
             Next
         End If
         dgvSpeed_Head_Data.DataSource = bl_Speed_Head_Data
@@ -265,14 +259,14 @@ Public Class frm208Report
         If listPosition_Data IsNot Nothing Then
             For i As Integer = 0 To listPosition_Data.Count - 1
 
-                Dim temp_Haed As New Position_Head_Data
+                Dim temp_Head As New Position_Head_Data
                 ' One-based, like the speed head. dgvPosition_Head_Data_CellDoubleClick subtracts
                 ' 1 to index listPosition_Data.
-                temp_Haed.Index = i + 1
+                temp_Head.Index = i + 1
 
                 Dim temp_Data = listPosition_Data(i)
-                temp_Haed.StartDateTime = temp_Data.StartDateTime
-                bl_Position_Head_Data.Add(temp_Haed)
+                temp_Head.StartDateTime = temp_Data.StartDateTime
+                bl_Position_Head_Data.Add(temp_Head)
             Next
         End If
         dgvPosition_Head_Data.DataSource = bl_Position_Head_Data
@@ -426,13 +420,13 @@ Public Class frm208Report
                 ' text to start with the same separator. An EventDateTime shorter than 10
                 ' characters makes Substring throw.
                 Dim FilterDate_Temp As String = Format(decoder.Get_Date(), "yyyy/MM/dd")
-                dgvSystemLog.DataSource = decoder.listSYSLOG_Data.FindAll(Function(invoice) invoice.EventDateTime.Substring(0, 10) = FilterDate_Temp)
+                dgvSystemLog.DataSource = decoder.listSYSLOG_Data.FindAll(Function(SysLog) SysLog.EventDateTime.Substring(0, 10) = FilterDate_Temp)
             Else
                 If rdobtnSelectDate.Checked Then
                     ' This uses the same 10-character prefix match as the car-date mode, applied
                     ' to the picker's date.
                     Dim FilterDate As String = Format(dtpSelectDate.Value, "yyyy/MM/dd")
-                    dgvSystemLog.DataSource = decoder.listSYSLOG_Data.FindAll(Function(invoice) invoice.EventDateTime.Substring(0, 10) = FilterDate)
+                    dgvSystemLog.DataSource = decoder.listSYSLOG_Data.FindAll(Function(SysLog) SysLog.EventDateTime.Substring(0, 10) = FilterDate)
                 End If
             End If
         End If
@@ -452,7 +446,7 @@ Public Class frm208Report
         dgvSystemLog.ReadOnly = True
     End Function
 
-    Private Sub dgvSpeed_Data_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvSpeed_Head_Data.CellDoubleClick
+    Private Sub dgvSpeed_Head_Data_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvSpeed_Head_Data.CellDoubleClick
         If e.RowIndex > -1 Then
             ' Cell 0 holds the one-based Index, not the row position, so the lookup stays right
             ' even after the head grid is sorted.
