@@ -67,11 +67,9 @@ Public Module mSystemLog
             Dim fs As New IO.FileStream(FilePath, IO.FileMode.Open, IO.FileAccess.Read)
             Dim Workbook As Object = Nothing
             Dim FileName As String = String.Empty
-            Dim BaseName As String = String.Empty
             Dim Extension As String = String.Empty
 
             FileName = IO.Path.GetFileName(FilePath)
-            BaseName = IO.Path.GetFileNameWithoutExtension(FileName)
             Extension = IO.Path.GetExtension(FileName)
 
             ' Both sides are upper-cased, so the extension match ignores case. .xls is read with
@@ -106,7 +104,6 @@ Public Module mSystemLog
                 ' The list is replaced on every call, so rows from an earlier load never
                 ' accumulate.
                 ListCodeComment = New List(Of CodeComment)
-                Dim RowCount As Integer = WorkSheetContent.LastRowNum
                 ' Row 0 is the header row. LastRowNum is the zero-based index of the last row, so
                 ' every data row up to it is read. A blank row still adds an entry with empty
                 ' strings, because the helper returns String.Empty for absent cells.
@@ -134,7 +131,6 @@ Public Module mSystemLog
                 Dim ErrorMsg As String = String.Empty
 
                 ListBreakMsg = New List(Of CodeComment)
-                Dim RowCount As Integer = WorkSheetContent.LastRowNum
                 For i As Integer = 1 To WorkSheetContent.LastRowNum
                     Code = Sheet_GetCellValue(WorkSheetContent, "代碼", i, 0, False)
                     ErrorMsg = Sheet_GetCellValue(WorkSheetContent, "錯誤訊息", i, 1, False)
@@ -155,7 +151,6 @@ Public Module mSystemLog
                 Dim ErrorMsg As String = String.Empty
 
                 ListEventMsg = New List(Of CodeComment)
-                Dim RowCount As Integer = WorkSheetContent.LastRowNum
                 For i As Integer = 1 To WorkSheetContent.LastRowNum
                     Code = Sheet_GetCellValue(WorkSheetContent, "代碼", i, 0, False)
                     ErrorMsg = Sheet_GetCellValue(WorkSheetContent, "錯誤訊息", i, 1, False)
@@ -176,7 +171,6 @@ Public Module mSystemLog
                 Dim ErrorMsg As String = String.Empty
 
                 ListActivityTypeMsg = New List(Of CodeComment)
-                Dim RowCount As Integer = WorkSheetContent.LastRowNum
                 For i As Integer = 1 To WorkSheetContent.LastRowNum
                     Code = Sheet_GetCellValue(WorkSheetContent, "代碼", i, 0, False)
                     ErrorMsg = Sheet_GetCellValue(WorkSheetContent, "錯誤訊息", i, 1, False)
@@ -198,7 +192,6 @@ Public Module mSystemLog
                 Dim ErrorMsg As String = String.Empty
 
                 ListWiReturnEventMsg = New List(Of CodeComment)
-                Dim RowCount As Integer = WorkSheetContent.LastRowNum
                 For i As Integer = 1 To WorkSheetContent.LastRowNum
                     Code = Sheet_GetCellValue(WorkSheetContent, "代碼", i, 0, False)
                     ErrorMsg = Sheet_GetCellValue(WorkSheetContent, "錯誤訊息", i, 1, False)
