@@ -18,10 +18,10 @@ Public Module mShare
     ''' With the default False the copied bytes are reversed before parsing, so {01,02} gives 0x0201
     ''' = 513. Passing True reads them in order and gives 258.
     ''' </summary>
-    Public Function ByteToInt32(ByRef SourceData As Byte(), ByVal StratIndex As Integer, ByVal Length As Integer, Optional ByVal Use_LittleEndian As Boolean = False) As Int32
+    Public Function ByteToInt32(ByRef SourceData As Byte(), ByVal StartIndex As Integer, ByVal Length As Integer, Optional ByVal Use_LittleEndian As Boolean = False) As Int32
         Dim RtVal As Int32 = 0
         Dim sTempData(Length - 1) As Byte
-        Array.Copy(SourceData, StratIndex, sTempData, 0, Length)
+        Array.Copy(SourceData, StartIndex, sTempData, 0, Length)
         If Not Use_LittleEndian Then
             Array.Reverse(sTempData)
         End If
@@ -31,11 +31,11 @@ Public Module mShare
         RtVal = Convert.ToInt32(StrSignal, 16)
         Return RtVal
     End Function
-    Public Function ByteToASCII(ByRef SourceData As Byte(), ByVal StratIndex As Integer, ByVal Length As Integer) As String
+    Public Function ByteToASCII(ByRef SourceData As Byte(), ByVal StartIndex As Integer, ByVal Length As Integer) As String
         Try
             Dim RtVal As String = String.Empty
             Dim sTempData(Length - 1) As Byte
-            Array.Copy(SourceData, StratIndex, sTempData, 0, Length)
+            Array.Copy(SourceData, StartIndex, sTempData, 0, Length)
             Dim iData As Integer
             For i As Integer = 0 To Length - 1
                 iData = Convert.ToInt32(CStr(sTempData(i)), 10)
@@ -49,11 +49,11 @@ Public Module mShare
             Return String.Empty
         End Try
     End Function
-    Public Function ByteToCHT(ByRef SourceData As Byte(), ByVal StratIndex As Integer, ByVal Length As Integer) As String
+    Public Function ByteToCHT(ByRef SourceData As Byte(), ByVal StartIndex As Integer, ByVal Length As Integer) As String
         Try
             Dim RtVal As String = String.Empty
             Dim sTempData(Length - 1) As Byte
-            Array.Copy(SourceData, StratIndex, sTempData, 0, Length)
+            Array.Copy(SourceData, StartIndex, sTempData, 0, Length)
             ' Big5 (code page 950) decoding keeps null bytes in the result.
             Dim obj_Big5 = Encoding.GetEncoding(950)
             RtVal = obj_Big5.GetString(sTempData)
@@ -62,11 +62,11 @@ Public Module mShare
             Return String.Empty
         End Try
     End Function
-    Public Function ByteToBig5(ByRef SourceData As Byte(), ByVal StratIndex As Integer, ByVal Length As Integer) As String
+    Public Function ByteToBig5(ByRef SourceData As Byte(), ByVal StartIndex As Integer, ByVal Length As Integer) As String
         Try
             Dim RtVal As String = String.Empty
             Dim sTempData(Length - 1) As Byte
-            Array.Copy(SourceData, StratIndex, sTempData, 0, Length)
+            Array.Copy(SourceData, StartIndex, sTempData, 0, Length)
             If Is_Big5_Encoding(sTempData) Then
                 Dim objEnd As Encoding = Encoding.GetEncoding(950)
                 ' Control characters 0 to 3, tabs and every space, including inner ones, are
@@ -96,11 +96,11 @@ Public Module mShare
         End If
         Return False
     End Function
-    Public Function ByteToBCD_Date(ByRef SourceData As Byte(), ByVal StratIndex As Integer, ByVal Length As Integer) As String
+    Public Function ByteToBCD_Date(ByRef SourceData As Byte(), ByVal StartIndex As Integer, ByVal Length As Integer) As String
         Try
             Dim RtVal As String = String.Empty
             Dim sTempData(Length - 1) As Byte
-            Array.Copy(SourceData, StratIndex, sTempData, 0, Length)
+            Array.Copy(SourceData, StartIndex, sTempData, 0, Length)
             ' Each byte is printed as two hex digits, so BCD 0x12 reads "12", and nibbles are not
             ' checked. Lengths other than 7, 4 or 2 return an empty string.
             Select Case Length
@@ -133,16 +133,15 @@ Public Module mShare
     ''' Here True reverses the bytes, the opposite of ByteToInt32. {0A,FF} with "-" gives "0A-FF",
     ''' or "FF-0A" with True.
     ''' </summary>
-    Public Function ByteToHex_for_Custom(ByRef SourceData As Byte(), ByVal StratIndex As Integer, ByVal Length As Integer, Optional ByVal Use_LittleEndian As Boolean = False, Optional Connect_Char As String = "") As String
+    Public Function ByteToHex_for_Custom(ByRef SourceData As Byte(), ByVal StartIndex As Integer, ByVal Length As Integer, Optional ByVal Use_LittleEndian As Boolean = False, Optional Connect_Char As String = "") As String
         Try
             Dim RtVal As String = String.Empty
             Dim sTempData(Length - 1) As Byte
-            Array.Copy(SourceData, StratIndex, sTempData, 0, Length)
+            Array.Copy(SourceData, StartIndex, sTempData, 0, Length)
             If Use_LittleEndian Then
                 Array.Reverse(sTempData)
             End If
             For i As Integer = 0 To sTempData.Length - 1
-                Dim sData As String = Hex(sTempData(i))
                 If i < sTempData.Length - 1 Then
                     RtVal = RtVal & Hex(sTempData(i)).PadLeft(2, "0"c) & Connect_Char
                 Else
@@ -154,11 +153,11 @@ Public Module mShare
             Return String.Empty
         End Try
     End Function
-    Public Function ByteToHex(ByRef SourceData As Byte(), ByVal StratIndex As Integer, ByVal Length As Integer) As String
+    Public Function ByteToHex(ByRef SourceData As Byte(), ByVal StartIndex As Integer, ByVal Length As Integer) As String
         Try
             Dim RtVal As String = String.Empty
             Dim sTempData(Length - 1) As Byte
-            Array.Copy(SourceData, StratIndex, sTempData, 0, Length)
+            Array.Copy(SourceData, StartIndex, sTempData, 0, Length)
             ' Reversal follows the host's byte order, so the output differs between little- and
             ' big-endian machines.
             If BitConverter.IsLittleEndian Then
@@ -176,11 +175,11 @@ Public Module mShare
             Return String.Empty
         End Try
     End Function
-    Public Function ByteToHex_FillZero(ByRef SourceData As Byte(), ByVal StratIndex As Integer, ByVal Length As Integer) As String
+    Public Function ByteToHex_FillZero(ByRef SourceData As Byte(), ByVal StartIndex As Integer, ByVal Length As Integer) As String
         Try
             Dim RtVal As String = String.Empty
             Dim sTempData(Length - 1) As Byte
-            Array.Copy(SourceData, StratIndex, sTempData, 0, Length)
+            Array.Copy(SourceData, StartIndex, sTempData, 0, Length)
             If BitConverter.IsLittleEndian Then
                 Array.Reverse(sTempData)
             End If
@@ -194,11 +193,11 @@ Public Module mShare
             Return String.Empty
         End Try
     End Function
-    Public Function ByteToBCD_Position(ByRef SourceData As Byte(), ByVal StratIndex As Integer, ByVal Length As Integer, Optional ByVal Use_LittleEndian As Boolean = True, Optional ByVal FillZero As Boolean = True) As String
+    Public Function ByteToBCD_Position(ByRef SourceData As Byte(), ByVal StartIndex As Integer, ByVal Length As Integer, Optional ByVal Use_LittleEndian As Boolean = True, Optional ByVal FillZero As Boolean = True) As String
         Try
             Dim RtVal As String = String.Empty
             Dim sTempData(Length - 1) As Byte
-            Array.Copy(SourceData, StratIndex, sTempData, 0, Length)
+            Array.Copy(SourceData, StartIndex, sTempData, 0, Length)
             ' The default True leaves the bytes in their original order.
             If Not Use_LittleEndian Then
                 Array.Reverse(sTempData)
