@@ -224,8 +224,6 @@ Public Class Analysis_Old
     ''' </summary>
     Function Check_All(ByRef Data As ArrayList, ByVal SP As Integer, ByVal EP As Integer) As Integer
         Dim Abnormal_Count As Integer = 0
-        Dim Start_Time, End_Time, Check_Time As DateTime
-        Dim Parts() As String
         With Me
             If .Speed_Config Is Nothing = False Then Abnormal_Count += Speed_Analysis(Data, SP, EP)
             If .RPM_Config Is Nothing = False Then Abnormal_Count += RPM_Analysis(Data, SP, EP)
